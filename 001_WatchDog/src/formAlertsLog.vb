@@ -34,11 +34,11 @@ Public Class formAlertsLog
 
             ' Picks the ADO.NET provider from the connection type, reusing the same connection
             ' string.
-            If value.ConnectionType = C1.Data.SchemaObjects.ConnectionTypeEnum.OLEDB Then
+            If value.ConnectionType = C1.Data.SchemaObjects.ConnectionTypeEnum.OleDb Then
                 _cnn = New OleDb.OleDbConnection
                 _cnn.ConnectionString = value.ConnectionString
                 _cmd = New OleDb.OleDbCommand
-            ElseIf value.ConnectionType = C1.Data.SchemaObjects.ConnectionTypeEnum.SQLSRV Then
+            ElseIf value.ConnectionType = C1.Data.SchemaObjects.ConnectionTypeEnum.SqlServer Then
                 _cnn = New SqlClient.SqlConnection
                 _cnn.ConnectionString = value.ConnectionString
                 _cmd = New SqlClient.SqlCommand

@@ -38,7 +38,7 @@ Public Class formAvailability
                 _cnn = New OleDb.OleDbConnection
                 _cnn.ConnectionString = value.ConnectionString
                 _cmd = New OleDb.OleDbCommand
-            ElseIf value.ConnectionType = C1.Data.SchemaObjects.ConnectionTypeEnum.SqlClient Then
+            ElseIf value.ConnectionType = C1.Data.SchemaObjects.ConnectionTypeEnum.SqlServer Then
                 _cnn = New SqlClient.SqlConnection
                 _cnn.ConnectionString = value.ConnectionString
                 _cmd = New SqlClient.SqlCommand
@@ -326,8 +326,8 @@ Public Class formAvailability
                 ' Only these four codes count as failures; every other status code counts as a
                 ' success. LoadTextItems uses the same list, and the two must stay in step.
                 Select Case CType(mRes.GetValue(0), StatusCode)
-                    Case StatusCode.HTTP_CLIENT_ERROR, StatusCode.HTTP_SERVER_ERROR, _
-                         StatusCode.PING_FAILED, StatusCode.FTP_FAILED
+                    Case StatusCode.ALERT_ERROR, StatusCode.ERROR, _
+                         StatusCode.SEND_ALERT_ERROR, StatusCode.SEND_ERROR
                         ' Each row is one StatusCode group, so column 1 holds that group's row
                         ' count.
                         failed += mRes.GetValue(1)
@@ -444,7 +444,7 @@ Public Class formAvailability
 
 
                             Select Case stCode
-                                Case StatusCode.FTP_FAILED, StatusCode.HTTP_CLIENT_ERROR, StatusCode.HTTP_SERVER_ERROR, StatusCode.PING_FAILED
+                                Case StatusCode.ALERT_ERROR, StatusCode.ERROR, StatusCode.SEND_ALERT_ERROR, StatusCode.SEND_ERROR
                                     failed += 1
                                 Case Else
                                     success += 1

@@ -42,7 +42,7 @@ Public Class formPages
 
             Dim _sql As String
 
-            If cnn.ConnectionType = C1.Data.SchemaObjects.ConnectionTypeEnum.MSAccess Then
+            If cnn.ConnectionType = C1.Data.SchemaObjects.ConnectionTypeEnum.OleDb Then
                 ' create the connection object
                 _conn = New System.Data.OleDb.OleDbConnection(cnn.ConnectionString)
                 _cmd = New System.Data.OleDb.OleDbCommand
@@ -54,7 +54,7 @@ Public Class formPages
                 _sql &= " WHERE RequestID = " & request
 
 
-            ElseIf cnn.ConnectionType = C1.Data.SchemaObjects.ConnectionTypeEnum.MSSQLServer Then
+            ElseIf cnn.ConnectionType = C1.Data.SchemaObjects.ConnectionTypeEnum.SqlServer Then
                 ' create the connection object
                 _conn = New System.Data.SqlClient.SqlConnection(cnn.ConnectionString)
                 _cmd = New System.Data.SqlClient.SqlCommand

@@ -122,7 +122,7 @@ Partial Public Class mainForm
         If My.Settings.MainFormLeft = 0 Or My.Settings.MainFormTop = 0 Then
             Me.Location = New Point(CInt((Screen.PrimaryScreen.Bounds.Width - Me.Width) / 2), CInt((Screen.PrimaryScreen.Bounds.Height - Me.Height) / 2))
         Else
-            Me.Location = New Point(CInt(My.Settings.MainFormTop), CInt(My.Settings.MainFormLeft))
+            Me.Location = New Point(CInt(My.Settings.MainFormLeft), CInt(My.Settings.MainFormTop))
         End If
         ' If this differs from the current style, VisualStyleChanged restyles the grids and
         ' tooltip and writes the value back to My.Settings.

@@ -12,7 +12,7 @@ Partial Public Class mainForm
     ' executed in main thread by invoking
 
     ' object to save monitor request response to db - invoked in execution thread
-    Public Function SaveResponseMethod(ByVal item As MonitoredItem) As Integer Implements OperationSet.SaveResponseMethod
+    Public Function SaveResponseMethod(ByVal item As MonitoredItem) As Integer
         Dim pageID As Integer = 0
         Dim rowID As Integer
         Dim dr As C1.Data.C1DataRow
@@ -25,7 +25,7 @@ Partial Public Class mainForm
             rowID = gridMonitors.FindRow(request.ID, 1, 0, False, True, False)
 
             ' set background according to state
-            If response.StatusCode = StatusCode.Changed Then
+            If response.StatusCode = StatusCode.SEND_ALERT_CHANGE Then
                 If rowID > -1 Then
                     gridMonitors.Rows(rowID).Style = gridMonitors.Styles("alert")
                 End If
@@ -33,7 +33,7 @@ Partial Public Class mainForm
                 ' save changed content to db
                 If item.Request.CheckContent Then
                     ' A page row is written only when IsChanged equals AlertOnChange, and only for
-                    ' responses whose status is Changed.
+                    ' responses whose status is SEND_ALERT_CHANGE.
                     If item.Response.IsChanged = item.Request.AlertOnChange Then
                         dr = dbPages.DataTable.AddNew()
                         dr("Data") = item.Response.Content
@@ -50,7 +50,7 @@ Partial Public Class mainForm
                         pageID = dbPages.CurrentRow("PK_ID")
                     End If
                 End If
-            ElseIf response.StatusCode = StatusCode.Error Then
+            ElseIf Not Global.ZALTETIX.Common.Tools.StatusIsOK(response.StatusCode) Then
                 If rowID > -1 Then
                     gridMonitors.Rows(rowID).Style = gridMonitors.Styles("error")
                 End If
@@ -80,7 +80,7 @@ Partial Public Class mainForm
 
             Dim Command As System.Data.Common.DbCommand
             ' select appropriate command for update
-            If cnn.ConnectionType = ConnectionTypeEnum.px_ConnectionTypeOLEDB Then
+            If cnn.ConnectionType = ConnectionTypeEnum.OleDb Then
                 Command = New System.Data.OleDb.OleDbCommand
                 ' A separate connection is opened for this one command. Only the connection string
                 ' is shared with cnn.
@@ -127,17 +127,17 @@ Partial Public Class mainForm
             ' above and the new response row.
             cnn.Update()
 
-            ' TimeOut and Changed are logged as warnings. Error, ConnectionError and ContentError
-            ' are logged as errors. Anything else is logged as normal.
+            ' SEND_ALERT_CHANGE is logged as a warning, the four failure codes as errors. Anything
+            ' else is logged as normal.
             Dim LogType As LogState
             Select Case response.StatusCode
-                Case StatusCode.Changed : LogType = LogState.lsWarning
-                Case StatusCode.Error : LogType = LogState.lsError
-                Case StatusCode.Normal : LogType = LogState.lsNormal
-                Case StatusCode.TimeOut : LogType = LogState.lsWarning
-                Case StatusCode.ConnectionError : LogType = LogState.lsError
-                Case StatusCode.ContentError : LogType = LogState.lsError
-                Case StatusCode.Up : LogType = LogState.lsNormal
+                Case StatusCode.SEND_ALERT_CHANGE : LogType = LogState.lsWarning
+                Case StatusCode.ERROR : LogType = LogState.lsError
+                Case StatusCode.OK : LogType = LogState.lsNormal
+                Case StatusCode.SEND_ERROR : LogType = LogState.lsError
+                Case StatusCode.ALERT_ERROR : LogType = LogState.lsError
+                Case StatusCode.SEND_ALERT_ERROR : LogType = LogState.lsError
+                Case StatusCode.SERVICE_RESTORED : LogType = LogState.lsNormal
                 Case Else : LogType = LogState.lsNormal
             End Select
 
@@ -165,15 +165,15 @@ Partial Public Class mainForm
 
         Dim rule As ZALTETIX.Common.MonitorRuleEx = item.Rule
         ' And on the flag value gives a nonzero number, which VB treats as True.
-        If rule.AlertType And NotificationType.ntEmail Then
+        If rule.AlertType And NotificationType.EMAIL Then
             resMsg &= SendEmailAlert(item.Response, item.Request, rule)
         End If
 
-        If rule.AlertType And NotificationType.ntSMS Then
+        If rule.AlertType And NotificationType.SMS Then
             resMsg &= SendSMSAlert(item.Response, item.Request, rule)
         End If
 
-        If rule.AlertType And NotificationType.ntPopUp Then
+        If rule.AlertType And NotificationType.POPUP_WINDOW Then
             resMsg &= SendPopupAlert(item)
         End If
 
@@ -197,15 +197,15 @@ Partial Public Class mainForm
             smtpAuthUser = Nothing
             smtpAuthPassword = Nothing
         End If
-        ' Up and ConnectionError use the configured templates. Every other status sends its own
+        ' SERVICE_RESTORED and SEND_ALERT_ERROR use the configured templates. Every other status sends its own
         ' description as both subject and body.
         emailAddress = rule.Email
-        If response.StatusCode = StatusCode.Up Then
+        If response.StatusCode = StatusCode.SERVICE_RESTORED Then
             subject = rule.EmailTextUp
             message = My.Settings.EmailServerUp
 
-        ElseIf response.StatusCode = StatusCode.ConnectionError Then
-            subject = rule.EmailTextUp
+        ElseIf response.StatusCode = StatusCode.SEND_ALERT_ERROR Then
+            subject = rule.EmailTextDown
             message = My.Settings.EmailServerDown
 
         Else
@@ -237,7 +237,7 @@ Partial Public Class mainForm
 
         ' This runs on the worker thread, so the database write is marshalled to the UI thread.
         ' Control.Invoke waits until it has finished.
-        gridMonitors.Invoke(saveAlertToLog, request.ID, response.ID, NotificationType.ntEmail, result)
+        gridMonitors.Invoke(saveAlertToLog, request.ID, response.ID, NotificationType.EMAIL, result)
         Return result
     End Function
 
@@ -267,7 +267,7 @@ Partial Public Class mainForm
         ' send sms
 
         phone = rule.Phone
-        If response.StatusCode = StatusCode.Up Then
+        If response.StatusCode = StatusCode.SERVICE_RESTORED Then
             message = rule.SMSTextUp
         Else
             message = rule.SMSTextDown
@@ -280,7 +280,7 @@ Partial Public Class mainForm
         gridMonitors.Invoke(saveSMSKeysCredits, New Object() {keys})
         keys = Nothing
 
-        gridMonitors.Invoke(saveAlertToLog, request.ID, response.ID, NotificationType.ntSMS, result)
+        gridMonitors.Invoke(saveAlertToLog, request.ID, response.ID, NotificationType.SMS, result)
         Return result
     End Function
 
@@ -293,7 +293,7 @@ Partial Public Class mainForm
 
             With notifyIcon
                 .BalloonTipTitle = ml_string(243, "Service: ") + item.Request.URL
-                If item.Response.StatusCode = StatusCode.Up Then
+                If item.Response.StatusCode = StatusCode.SERVICE_RESTORED Then
                     .BalloonTipIcon = ToolTipIcon.Info
                     .BalloonTipText = rule.PopupTextUp
                 Else
@@ -311,7 +311,7 @@ Partial Public Class mainForm
 
         ' The popup outcome is logged like email and SMS. result stays Nothing on success, which
         ' is stored as "OK".
-        gridMonitors.Invoke(saveAlertToLog, item.Request.ID, item.Response.ID, NotificationType.ntPopUp, result)
+        gridMonitors.Invoke(saveAlertToLog, item.Request.ID, item.Response.ID, NotificationType.POPUP_WINDOW, result)
         Return result
     End Function
 
@@ -400,7 +400,7 @@ Partial Public Class mainForm
         Dim statusError As Integer = 0
 
         ' Call to update pie chart
-        If cnn.ConnectionType = ConnectionTypeEnum.px_ConnectionTypeOLEDB Then
+        If cnn.ConnectionType = ConnectionTypeEnum.OleDb Then
             Command = New System.Data.OleDb.OleDbCommand
             Command.Connection = New System.Data.OleDb.OleDbConnection(cnn.ConnectionString)
             Command.CommandType = CommandType.Text
@@ -425,9 +425,9 @@ Partial Public Class mainForm
             ' show all responses from log for specified response
             While Reader.Read()
                 Select Case CType(Reader.GetValue(0), StatusCode)
-                    ' ConnectionError, ContentError, Error and TimeOut count as unavailable. Every
-                    ' other status, including Changed and Up, counts as available.
-                    Case StatusCode.ConnectionError, StatusCode.ContentError, StatusCode.Error, StatusCode.TimeOut
+                    ' The four failure codes count as unavailable. Every other status, including
+                    ' SEND_ALERT_CHANGE and SERVICE_RESTORED, counts as available.
+                    Case StatusCode.ALERT_ERROR, StatusCode.ERROR, StatusCode.SEND_ALERT_ERROR, StatusCode.SEND_ERROR
                         statusError += Reader.GetValue(1)
                     Case Else
                         statusOk += Reader.GetValue(1)
@@ -527,7 +527,7 @@ Partial Public Class mainForm
         Dim Reader As System.Data.Common.DbDataReader
         Dim index As Integer = 0
 
-        If cnn.ConnectionType = ConnectionTypeEnum.px_ConnectionTypeOLEDB Then
+        If cnn.ConnectionType = ConnectionTypeEnum.OleDb Then
             Command = New System.Data.OleDb.OleDbCommand
             Command.Connection = New System.Data.OleDb.OleDbConnection(cnn.ConnectionString)
             Command.CommandType = CommandType.Text

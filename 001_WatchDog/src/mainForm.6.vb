@@ -338,7 +338,7 @@ Partial Public Class mainForm
                 ' the parameter "@ID" so the shared code below can look it up by name.
                 oCommand.CommandText = "SELECT Max(dtCreated), Min(dtCreated) FROM MonitorResponses WHERE RequestID = ?"
                 oCommand.Parameters.Add(New System.Data.OleDb.OleDbParameter("@ID", Data.OleDb.OleDbType.Integer))
-            ElseIf cnn.ConnectionType = C1.Data.SchemaObjects.ConnectionTypeEnum.SqlClient Then
+            ElseIf cnn.ConnectionType = C1.Data.SchemaObjects.ConnectionTypeEnum.SqlServer Then
                 oConnection = New System.Data.SqlClient.SqlConnection(cnn.ConnectionString)
                 oCommand = New System.Data.SqlClient.SqlCommand
                 oCommand.Connection = oConnection
@@ -393,7 +393,7 @@ Partial Public Class mainForm
                 oCommand.Parameters.Add(New System.Data.OleDb.OleDbParameter("@StartDate", Data.OleDb.OleDbType.Date))
                 oCommand.Parameters.Add(New System.Data.OleDb.OleDbParameter("@EndDate", Data.OleDb.OleDbType.Date))
                 oCommand.Parameters.Add(New System.Data.OleDb.OleDbParameter("@ID", Data.OleDb.OleDbType.Integer))
-            ElseIf cnn.ConnectionType = C1.Data.SchemaObjects.ConnectionTypeEnum.SqlClient Then
+            ElseIf cnn.ConnectionType = C1.Data.SchemaObjects.ConnectionTypeEnum.SqlServer Then
                 oConnection = New System.Data.SqlClient.SqlConnection(cnn.ConnectionString)
                 oCommand = New System.Data.SqlClient.SqlCommand
                 oCommand.Connection = oConnection

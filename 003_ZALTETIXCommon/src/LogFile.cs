@@ -3,12 +3,18 @@ using System;
 namespace ZALTETIX.Common
 {
     /// <summary>
-    /// Write is empty, so nothing passed to it is recorded anywhere.
+    /// Write appends each message as one line to the file FileName() names, in the current
+    /// directory.
     /// </summary>
     public sealed class LogFile
     {
+        private static readonly object sync = new object();
+
         public static void Write(string message)
         {
+            // Work-queue threads log at once, so the appends are serialised.
+            lock (sync)
+                System.IO.File.AppendAllText(FileName(), message + Environment.NewLine);
         }
 
         public static string FileName()
