@@ -310,6 +310,11 @@ Public Class formEditMonitor
         Return sbDays.ToString
     End Function
 
+    Private Sub gridRules_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+        ' Rules are changed through the rule dialog; the grid keeps showing what they hold.
+        UpdateRulesGrid()
+    End Sub
+
     Private Sub gridRules_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles gridRules.DoubleClick
         EditRule()
     End Sub
@@ -393,6 +398,17 @@ Public Class formEditMonitor
             End If
         End If
 
+    End Sub
+
+    Private Sub AddRule()
+        Dim f As New formEditRule
+        f.VisualStyle = VisualStyle
+        If f.ShowDialog = Windows.Forms.DialogResult.OK Then
+            Dim rule As New MonitorRuleEx
+            StoreRule(f, rule)
+            _rules.Add(rule)
+            UpdateRulesGrid()
+        End If
     End Sub
 
     Private Sub DeleteRule()

@@ -198,7 +198,6 @@ Public Class formEditRule
     End Sub
 
     Private Sub ml_UpdateControls()
-        Me.Text = MLString.ml_string(233, "Edit rule")
         Me.chkEnabled.Text = MLString.ml_string(21, "Enabled")
         Me.lblName.Text = MLString.ml_string(22, "Name:")
         Me.lblStartTime.Text = MLString.ml_string(273, "Start Time")

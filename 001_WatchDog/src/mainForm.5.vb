@@ -1,5 +1,5 @@
 Imports ZALTETIX.Common
-Imports SMSAPI
+Imports WatchDog.SMSAPI
 Imports BlackHen.Threading
 Imports C1.Win.C1FlexGrid
 Imports C1.Data.SchemaObjects
@@ -239,6 +239,14 @@ Partial Public Class mainForm
         ' Control.Invoke waits until it has finished.
         gridMonitors.Invoke(saveAlertToLog, request.ID, response.ID, NotificationType.EMAIL, result)
         Return result
+    End Function
+
+    Private Function GetSMSKeysMethod() As SMSKey()
+        Dim keys As New List(Of SMSKey)
+        For Each row As DataRow In dbSMSKeys.DataTable.Rows
+            keys.Add(New SMSKey(CStr(row("Key")), CInt(row("Credits"))))
+        Next
+        Return keys.ToArray()
     End Function
 
     Private Sub SaveSMSKeysCreditsMethod(ByRef keys As SMSKey())

@@ -220,6 +220,7 @@ namespace ZALTETIX.Common {
 			SqlDataReader reader = command.ExecuteReader();
 			if (reader.Read()) {
 				int index = 0;
+				ID = id;
 				RequestID = Converters.ToInt(reader[index++]);
 				StartTime = Converters.ToDate(reader[index++]).TimeOfDay;
 				EndTime = Converters.ToDate(reader[index++]).TimeOfDay;
@@ -308,6 +309,7 @@ namespace ZALTETIX.Common {
 			SqlDataReader reader = command.ExecuteReader();
 			if (reader.Read()) {
 				int index = 0;
+				ID = id;
 				RequestID = Converters.ToInt(reader[index++]);
 				StartTime = Converters.ToDate(reader[index++]).TimeOfDay;
 				EndTime = Converters.ToDate(reader[index++]).TimeOfDay;

@@ -263,7 +263,7 @@ Namespace My
         End Property
 
         <Global.System.Configuration.UserScopedSettingAttribute(), _
-         Global.System.Configuration.DefaultSettingValueAttribute("Blue")> _
+         Global.System.Configuration.DefaultSettingValueAttribute("Office2007Blue")> _
         Public Property VisualStyle() As Global.C1.Win.C1Ribbon.VisualStyle
             Get
                 Return CType(Me("VisualStyle"), Global.C1.Win.C1Ribbon.VisualStyle)

@@ -1,5 +1,5 @@
 Imports System.Collections.Specialized
-Imports Global.ZALTETIX.Common
+Imports ZALTETIX.Common
 
 Namespace ZALTETIX.Application
     ''' <summary>
