@@ -304,6 +304,7 @@ Partial Public Class mainForm
             frmClear.EndDate = ToDate
             frmClear.Text = String.Format(MLString.ml_string(246, "Clear statistics for {0}"), dbMonitors.CurrentRow.Item("Name"))
             If frmClear.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                FromDate = frmClear.StartDate : ToDate = frmClear.EndDate
                 Me.Cursor = Cursors.WaitCursor
 
                 ClearStatistics(dbMonitors.CurrentRow.Item("ID"), FromDate, ToDate)

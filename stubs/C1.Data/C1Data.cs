@@ -42,13 +42,19 @@ namespace C1.Data
     public class C1DataRow : DataRow
     {
         internal C1DataRow(DataRowBuilder builder) : base(builder) { }
+        internal bool IsNew;
 
         // A row from AddNew joins its table when the code ends it with EndEdit, and becomes the current row.
+        // (A row that a later Fill removed stays out.)
         public new void EndEdit()
         {
-            if (RowState != DataRowState.Detached) { base.EndEdit(); return; }
-            Table.Rows.Add(this);
-            ((C1DataTable)Table).Owner?.MoveTo(this);
+            if (IsNew && RowState == DataRowState.Detached)
+            {
+                IsNew = false;
+                Table.Rows.Add(this);
+                ((C1DataTable)Table).Owner?.MoveTo(this);
+            }
+            else if (RowState != DataRowState.Detached) base.EndEdit();
         }
     }
 
@@ -61,6 +67,7 @@ namespace C1.Data
         public C1DataRow AddNew()
         {
             var row = (C1DataRow)NewRow();
+            row.IsNew = true;
             Owner?.SetPending(row);
             return row;
         }

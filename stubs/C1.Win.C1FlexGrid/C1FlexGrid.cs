@@ -324,6 +324,7 @@ namespace C1.Win.C1FlexGrid
                     Cols.Add(c);
                 }
                 AddBoundColumns();
+                Extend();
                 Sync();
             }
         }
@@ -381,12 +382,12 @@ namespace C1.Win.C1FlexGrid
             return -1;
         }
 
-        // Fits each column (but a filling last one) to its header and cells: all rows of a grid of up to 500
+        // Fits each column (but a filling last one) to its header and cells: all rows of a grid of up to 100
         // rows, else the rows on screen and the last row (Mono's own auto-size reads every row).
         public void AutoSizeCols()
         {
             int first = Math.Max(Dgv.FirstDisplayedScrollingRowIndex, 0), shown = Dgv.DisplayedRowCount(true);
-            var rows = Dgv.RowCount <= 500 ? Enumerable.Range(0, Dgv.RowCount)
+            var rows = Dgv.RowCount <= 100 ? Enumerable.Range(0, Dgv.RowCount)
                 : Enumerable.Range(first, Math.Min(shown, Dgv.RowCount - first)).Concat(new[] { Dgv.RowCount - 1 });
             foreach (DataGridViewColumn c in Dgv.Columns)
                 if (c.Visible && c.AutoSizeMode != DataGridViewAutoSizeColumnMode.Fill)
@@ -457,6 +458,7 @@ namespace C1.Win.C1FlexGrid
 
         void OnListChanged(object sender, ListChangedEventArgs e)
         {
+            if (e.ListChangedType == ListChangedType.Reset) BoundStyles.Clear();
             if (e.ListChangedType == ListChangedType.Reset || e.ListChangedType == ListChangedType.PropertyDescriptorAdded) AddBoundColumns();
             Sync();
         }
@@ -490,11 +492,15 @@ namespace C1.Win.C1FlexGrid
             SetRowCol(cc == null ? (row < Rows.Fixed ? row : -1) : cc.RowIndex + Rows.Fixed, cc?.ColumnIndex ?? col);
         }
 
+        // RowColChange is raised when the cursor moves to another data row or column; any row outside the
+        // data rows (e.g. Row = 0, the header) counts as "no row".
         void SetRowCol(int r, int c)
         {
-            if (r == row && c == col) return;
+            Func<int, int> dataRow = x => x >= Rows.Fixed && x < Rows.Count ? x : -1;
+            bool moved = dataRow(r) != dataRow(row) || c != col;
             row = r;
             col = c;
+            if (!moved) return;
             if (table != null) table.Position = r >= Rows.Fixed ? r - Rows.Fixed : -1;
             RowColChange?.Invoke(this, EventArgs.Empty);
         }
