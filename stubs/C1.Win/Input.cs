@@ -74,6 +74,13 @@ namespace C1.Win.C1Input
         public Type DataType { get; set; } = typeof(decimal);
         public FormatTypeEnum FormatType { get; set; }
         public PostValidation PostValidation { get; } = new PostValidation();
+        // Mono's up-down box draws right-aligned text outside its visible part: Right is kept, not applied.
+        public new HorizontalAlignment TextAlign
+        {
+            get { return align; }
+            set { align = value; base.TextAlign = value == HorizontalAlignment.Right ? HorizontalAlignment.Left : value; }
+        }
+        HorizontalAlignment align;
         public new object Value
         {
             get { return Convert.ChangeType(base.Value, DataType ?? typeof(decimal)); }

@@ -164,13 +164,16 @@ namespace C1.Win.C1Ribbon
             foreach (var tab in Tabs)
             {
                 var page = new TabPage();
-                var flow = new FlowLayoutPanel { Dock = DockStyle.Fill, WrapContents = false };
+                var flow = new FlowLayoutPanel { Dock = DockStyle.Fill, WrapContents = false, AutoScroll = true };
                 foreach (var g in tab.Groups)
                 {
-                    var box = new GroupBox { AutoSize = true, AutoSizeMode = AutoSizeMode.GrowAndShrink };
-                    var inner = new FlowLayoutPanel { AutoSize = true, AutoSizeMode = AutoSizeMode.GrowAndShrink, WrapContents = false, Dock = DockStyle.Fill };
+                    // Each group is as wide as its buttons; the strip scrolls when the groups are wider than the window.
+                    var box = new GroupBox();
+                    var inner = new FlowLayoutPanel { WrapContents = false, Dock = DockStyle.Fill };
                     AddControls(inner.Controls, g.Items);
                     box.Controls.Add(inner); flow.Controls.Add(box);
+                    Action fit = () => box.Size = inner.GetPreferredSize(Size.Empty) + box.Size - box.DisplayRectangle.Size;
+                    fit(); inner.Layout += (s, e) => fit();
                     g.View = box; g.Sync();
                 }
                 page.Controls.Add(flow); tabs.TabPages.Add(page);
@@ -196,7 +199,7 @@ namespace C1.Win.C1Ribbon
                 else c = new Button { TextAlign = ContentAlignment.BottomCenter };
                 if (c is ButtonBase bb)
                 {
-                    bb.Image = it.LargeImage ?? it.SmallImage; bb.AutoSize = true; bb.MinimumSize = new Size(56, 46);
+                    bb.Image = it.LargeImage ?? it.SmallImage; bb.AutoSize = true; if (bb is Button pb) pb.AutoSizeMode = AutoSizeMode.GrowAndShrink; bb.MinimumSize = new Size(56, 46);
                     bb.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageAboveText;
                     if (!(it is RibbonMenu)) bb.Click += (s, e) => it.UserClick();
                 }

@@ -1,7 +1,8 @@
 // Stand-in for ComponentOne C1Sizer (C1.Win.C1Sizer): a Panel that lays its children out on the grid
 // given by GridDefinition ("percent:IsSplitter:IsFixedSize;" per row, a tab, then the same per
 // column; percent of the sizer's size). Each child keeps the cells it covered when initialization
-// ended; on resize fixed bands keep their size and the others share the rest in proportion.
+// ended (at its designed place); on resize fixed bands keep their size (scaled with the form's
+// font) and the others share the rest in proportion.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -40,7 +41,30 @@ namespace C1.Win.C1Sizer
             .ToArray();
 
         public void BeginInit() { initializing = true; }
-        public void EndInit() { initializing = false; design = ClientSize; cells.Clear(); PerformLayout(); }
+        public void EndInit()
+        {
+            initializing = false; design = ClientSize; cells.Clear();
+            foreach (Control c in Controls) Cell(c);
+            PerformLayout();
+        }
+
+        protected override void ScaleControl(SizeF factor, BoundsSpecified specified)
+        {
+            base.ScaleControl(factor, specified);
+            design = new Size((int)Math.Round(design.Width * factor.Width), (int)Math.Round(design.Height * factor.Height));
+        }
+
+        // The bands a child covers: those it overlaps by more than a few pixels.
+        Rectangle Cell(Control c)
+        {
+            if (cells.TryGetValue(c, out var r)) return r;
+            if (design.IsEmpty) design = ClientSize;
+            Bands(cols, design.Width, design.Width, out var cp, out var cs);
+            Bands(rows, design.Height, design.Height, out var rp, out var rs);
+            int c0 = First(cp, cs, c.Left + 2), r0 = First(rp, rs, c.Top + 2);
+            r = new Rectangle(c0, r0, Math.Max(c0, Last(cp, c.Right - 2)), Math.Max(r0, Last(rp, c.Bottom - 2)));
+            return cells[c] = r;
+        }
 
         void Bands(Band[] b, int total, int designTotal, out int[] pos, out int[] size)
         {
@@ -63,17 +87,11 @@ namespace C1.Win.C1Sizer
         {
             base.OnLayout(e);
             if (initializing || rows.Length == 0 || cols.Length == 0) return;
-            if (design.IsEmpty) design = ClientSize;
             Bands(cols, ClientSize.Width, design.Width, out var cp, out var cs);
             Bands(rows, ClientSize.Height, design.Height, out var rp, out var rs);
             foreach (Control c in Controls)
             {
-                if (!cells.TryGetValue(c, out var r))
-                {
-                    int c0 = First(cp, cs, c.Left), r0 = First(rp, rs, c.Top);
-                    r = new Rectangle(c0, r0, Math.Max(c0, Last(cp, c.Right)), Math.Max(r0, Last(rp, c.Bottom)));
-                    cells[c] = r;
-                }
+                var r = Cell(c);
                 c.SetBounds(cp[r.X], rp[r.Y], cp[r.Width] + cs[r.Width] - cp[r.X], rp[r.Height] + rs[r.Height] - rp[r.Y]);
             }
         }
