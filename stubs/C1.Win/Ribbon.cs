@@ -116,7 +116,7 @@ namespace C1.Win.C1Ribbon
 
     public class C1Ribbon : Control, ISupportInitialize, IRibbonHost
     {
-        readonly ToolStrip strip = new ToolStrip { Dock = DockStyle.Top, GripStyle = ToolStripGripStyle.Hidden };
+        readonly ToolStrip strip = new ToolStrip { Dock = DockStyle.Top, GripStyle = ToolStripGripStyle.Hidden, ShowItemToolTips = false };
         readonly TabControl tabs = new TabControl { Dock = DockStyle.Fill };
         RibbonApplicationMenu appMenu; RibbonConfigToolBar config;
         bool built;
