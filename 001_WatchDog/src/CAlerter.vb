@@ -70,7 +70,7 @@ Public Class CAlerter
                 cResult = MLString.ml_string(181, "Invalid phone number")
             Case SMSAPI.SMSResponseCode.MessageTooLong
                 cResult = MLString.ml_string(182, "Message too long")
-            Case SMSAPI.SMSResponseCode.None
+            Case SMSAPI.SMSResponseCode.None, SMSAPI.SMSResponseCode.UnknownError
                 cResult = MLString.ml_string(183, "Unknown error")
             Case SMSAPI.SMSResponseCode.NoSMSLeft
                 cResult = MLString.ml_string(184, "No SMS left")

@@ -94,7 +94,7 @@ Public Class formAlertsLog
                 If TypeOf (_cmd) Is OleDb.OleDbCommand Then
                     ' OLE DB binds the "?" placeholder by position, so the single parameter below
                     ' supplies the monitor ID.
-                    _cmd.CommandText = "SELECT AlertsLog.dtCreated, AlertsLog.AlertType, MonitorRequests.Name, MonitorResponses.StatusCode, AlertsLog.AlertError FROM MonitorRequests, MonitorResponses INNER JOIN AlertsLog ON MonitorResponses.ID = AlertsLog.FK_RequestID WHERE MonitorRequests.ID = ?"
+                    _cmd.CommandText = "SELECT AlertsLog.dtCreated, AlertsLog.AlertType, MonitorRequests.Name, MonitorResponses.StatusCode, AlertsLog.AlertError FROM MonitorRequests, MonitorResponses INNER JOIN AlertsLog ON MonitorResponses.ID = AlertsLog.FK_ResponseID WHERE MonitorRequests.ID = AlertsLog.FK_RequestID AND MonitorRequests.ID = ?"
                     ' Clearing stops parameters from piling up when LoadData runs more than once.
                     _cmd.Parameters.Clear()
                     Dim _param As Data.Common.DbParameter = _cmd.CreateParameter()

@@ -121,10 +121,15 @@ Partial Public Class mainForm
             dr("AlertError") = response.AlertError
             dr("PageID") = pageID
             dr.EndEdit()
-            dr = Nothing
 
             ' One Update writes the pending edits on this connection: the monitor row changed
             ' above and the new response row.
+            cnn.Update()
+            ' The alerts of this check were logged before the response had its ID: point them at it.
+            For Each alert As C1.Data.C1DataRow In dbAlertsLog.DataTable.Rows
+                If NullToInteger(alert("FK_ResponseID")) = 0 And alert("FK_RequestID") = request.ID Then alert("FK_ResponseID") = dr("ID") : alert.EndEdit()
+            Next
+            dr = Nothing
             cnn.Update()
 
             ' SEND_ALERT_CHANGE is logged as a warning, the four failure codes as errors. Anything
@@ -308,8 +313,9 @@ Partial Public Class mainForm
                     .BalloonTipIcon = ToolTipIcon.Error
                     .BalloonTipText = rule.PopupTextDown
                 End If
-                ' Requests a 30 000 ms (30 s) balloon display time.
-                .ShowBalloonTip(30000)
+                ' Requests a 30 000 ms (30 s) balloon display time, shown from the UI thread: under
+                ' Mono a balloon opened on the worker thread is never drawn.
+                gridMonitors.Invoke(New MethodInvoker(Sub() notifyIcon.ShowBalloonTip(30000)))
             End With
 
         Catch ex As Exception
@@ -331,8 +337,9 @@ Partial Public Class mainForm
             dr("FK_RequestID") = RequestID
             dr("FK_ResponseID") = ResponseID
             dr("AlertType") = AlertType
-            ' A Nothing error is stored as "OK", so successful alerts are logged too.
-            If AlertError Is Nothing Then
+            dr("dtCreated") = Date.Now()
+            ' A Nothing or empty error (SMS reports success as "") is stored as "OK", so successful alerts are logged too.
+            If String.IsNullOrEmpty(AlertError) Then
                 dr("AlertError") = "OK"
             Else
                 dr("AlertError") = AlertError
