@@ -94,11 +94,12 @@ Public Class formEmailSettings
 #Region "ButtonOk click handler"
     Private Sub buttonOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonOk.Click
         ' The plain And, not AndAlso, runs every check, so each bad field gets its error marker in
-        ' one pass. Because CheckTextUp runs last, the Server Up tab ends up selected when both
-        ' templates are empty. The dialog stays open unless every check passes, since buttonOk has
-        ' no DialogResult of its own.
-        If (CheckFromAddress() And CheckServerName() And CheckServerPort() And _
-            CheckUserName() And CheckPassword() And CheckTextDown() And CheckTextUp()) Then
+        ' one pass. Because CheckTextUp runs after CheckTextDown, the Server Up tab ends up selected
+        ' when both templates are empty. The template checks run first: selecting a tab moves the
+        ' focus under Mono, and the left field's Validated handler would clear its new error. The
+        ' dialog stays open unless every check passes, since buttonOk has no DialogResult of its own.
+        If (CheckTextDown() And CheckTextUp() And CheckFromAddress() And CheckServerName() And _
+            CheckServerPort() And CheckUserName() And CheckPassword()) Then
             ' Setting DialogResult closes the modal dialog and reports OK to the caller.
             Me.DialogResult = Windows.Forms.DialogResult.OK
         End If
