@@ -338,7 +338,8 @@ Partial Public Class mainForm
             dr("FK_ResponseID") = ResponseID
             dr("AlertType") = AlertType
             dr("dtCreated") = Date.Now()
-            ' A Nothing or empty error (SMS reports success as "") is stored as "OK", so successful alerts are logged too.
+            ' A Nothing or empty error (SMS reports success as "") is stored as "OK", so successful
+            ' alerts are logged too.
             If String.IsNullOrEmpty(AlertError) Then
                 dr("AlertError") = "OK"
             Else
