@@ -23,6 +23,11 @@ Public Class formPrint
         _replyTimes = If(replyTimes, New Integer() {})
         _loadTimes = If(loadTimes, New Integer() {})
         _dates = If(dates, New Date() {})
+        ' The availability window reads its points newest first; the chart draws them in time order.
+        Dim count As Integer = Math.Min(_replyTimes.Length, Math.Min(_loadTimes.Length, _dates.Length))
+        Array.Sort(CType(_dates.Clone(), Date()), _replyTimes, 0, count)
+        Array.Sort(CType(_dates.Clone(), Date()), _loadTimes, 0, count)
+        Array.Sort(_dates, 0, count)
         If previewBox.Image IsNot Nothing Then previewBox.Image.Dispose()
         previewBox.Image = RenderPage()
     End Sub

@@ -438,6 +438,9 @@ Partial Public Class mainForm
         If Me.WindowState = FormWindowState.Minimized Then
             Me.Hide()
         Else
+            ' Under Mono, Restore's Show raises Resize while still minimised and so hides the form
+            ' again; the Normal state that follows shows it for good.
+            If Not Me.Visible AndAlso Me.Created Then Me.Show()
             My.Settings.MainFormLeft = Me.Left
             My.Settings.MainFormTop = Me.Top
             My.Settings.MainFormHeight = Me.Height
@@ -481,8 +484,12 @@ Partial Public Class mainForm
         frmRegister = Nothing
     End Sub
     Private Sub buttonHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonHelp.Click
-        ' The help file opened is the one named in the help provider's HelpNamespace.
-        Help.ShowHelp(Me, appHelp.HelpNamespace)
+        ' The help opened is the one named in the help provider's HelpNamespace (an address, or a
+        ' file beside the program), in the program's own viewer: Mono's Help.ShowHelp shows nothing.
+        Dim frmHelp As New formBrowser()
+        frmHelp.VisualStyle = Me.VisualStyle
+        frmHelp.Show()
+        frmHelp.URL = New Uri(New Uri(Application.StartupPath & "/"), appHelp.HelpNamespace).ToString()
     End Sub
 #End Region
     Private Sub mainForm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown

@@ -569,7 +569,7 @@ Partial Class mainForm
         'notifyIcon
         '
         Me.notifyIcon.ContextMenuStrip = Me.trayMenu
-        Me.notifyIcon.Icon = CType(resources.GetObject("notifyIcon.Icon"), System.Drawing.Icon)
+        Me.notifyIcon.Icon = If(CType(resources.GetObject("notifyIcon.Icon"), System.Drawing.Icon), Me.Icon)
         Me.notifyIcon.Text = "WatchDog"
         Me.notifyIcon.Visible = True
         '

@@ -246,6 +246,7 @@ namespace C1.Win.C1FlexGrid
         bool syncing, redraw = true, extendLastCol;
         string columnInfo, styleInfo;
         HighLightEnum highLight;
+        VisualStyle visualStyle;
         SelectionModeEnum selectionMode;
         AllowDraggingEnum allowDragging;
 
@@ -275,7 +276,7 @@ namespace C1.Win.C1FlexGrid
         // Columns never sort (the rows are the data source's or the code's order); the setting is kept.
         public AllowSortingEnum AllowSorting { get; set; }
         public FocusRectEnum FocusRect { get; set; }
-        public VisualStyle VisualStyle { get; set; }
+        public VisualStyle VisualStyle { get => visualStyle; set { visualStyle = value; ApplyStyles(); } }
         public HighLightEnum HighLight { get => highLight; set { highLight = value; ApplyStyles(); } }
 
         public new Util.BaseControls.BorderStyleEnum BorderStyle
@@ -439,6 +440,15 @@ namespace C1.Win.C1FlexGrid
             var h = Styles["Fixed"];
             if (!h.BackColor.IsEmpty || !h.ForeColor.IsEmpty) Dgv.EnableHeadersVisualStyles = false;
             h.ApplyTo(Dgv.ColumnHeadersDefaultCellStyle);
+            // An Office 2007 style colours the header row and the empty area in the style's colours.
+            if (visualStyle != VisualStyle.Custom)
+            {
+                bool black = visualStyle == VisualStyle.Office2007Black;
+                Dgv.EnableHeadersVisualStyles = false;
+                Dgv.ColumnHeadersDefaultCellStyle.BackColor = black ? Color.FromArgb(83, 83, 83) : visualStyle == VisualStyle.Office2007Blue ? Color.FromArgb(191, 219, 255) : Color.FromArgb(208, 212, 221);
+                Dgv.ColumnHeadersDefaultCellStyle.ForeColor = black ? Color.White : Color.Black;
+                Dgv.BackgroundColor = black ? Color.FromArgb(140, 140, 140) : visualStyle == VisualStyle.Office2007Blue ? Color.FromArgb(227, 239, 255) : Color.FromArgb(240, 241, 245);
+            }
             var sel = Styles["Highlight"];
             var st = Dgv.DefaultCellStyle;
             if (!sel.BackColor.IsEmpty) st.SelectionBackColor = sel.BackColor;

@@ -20,12 +20,16 @@ namespace C1.Win.C1Ribbon
     public class C1RibbonForm : Form
     {
         VisualStyle style = VisualStyle.Office2007Blue;
+        public C1RibbonForm() { BackColor = Back(style); }
         public event EventHandler VisualStyleChanged;
         public VisualStyle VisualStyle
         {
             get { return style; }
-            set { if (style == value) return; style = value; VisualStyleChanged?.Invoke(this, EventArgs.Empty); }
+            set { if (style == value) return; style = value; BackColor = Back(value); VisualStyleChanged?.Invoke(this, EventArgs.Empty); }
         }
+        // The window colour of each Office 2007 style (the controls on it take it up); others keep the system's.
+        static Color Back(VisualStyle s) => s == VisualStyle.Office2007Blue ? Color.FromArgb(191, 219, 255)
+            : s == VisualStyle.Office2007Silver ? Color.FromArgb(208, 212, 221) : s == VisualStyle.Office2007Black ? Color.FromArgb(140, 140, 140) : SystemColors.Control;
     }
 
     public class RibbonCollection<T> : Collection<T> where T : RibbonItem

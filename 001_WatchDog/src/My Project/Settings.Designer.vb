@@ -13,6 +13,11 @@ Namespace My
 
         Private Shared Sub AutoSaveSettings(ByVal sender As Global.System.Object, ByVal e As Global.System.EventArgs)
             If My.Application.SaveMySettingsOnExit Then
+                ' Mono writes a setting still at its default as an empty value, which would replace the
+                ' default on the next start; a value set again is written as it is.
+                For Each p As Global.System.Configuration.SettingsProperty In My.Settings.Properties
+                    My.Settings(p.Name) = My.Settings(p.Name)
+                Next
                 My.Settings.Save()
             End If
         End Sub
@@ -98,7 +103,7 @@ Namespace My
         End Property
 
         <Global.System.Configuration.UserScopedSettingAttribute(), _
-         Global.System.Configuration.DefaultSettingValueAttribute("")> _
+         Global.System.Configuration.DefaultSettingValueAttribute("README.md")> _
         Public Property HelpURL() As String
             Get
                 Return CType(Me("HelpURL"), String)
