@@ -128,7 +128,9 @@ Partial Public Class mainForm
     ''' replace the restore position.
     ''' </summary>
     Private Sub mainForm_Move(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Move
-        If Me.WindowState = FormWindowState.Normal Then
+        ' Nothing is stored before the window exists: New reads the stored place after
+        ' InitializeComponent has moved and sized the form.
+        If Me.WindowState = FormWindowState.Normal And Me.Created Then
             My.Settings.MainFormLeft = Me.Left
             My.Settings.MainFormTop = Me.Top
         End If
@@ -434,13 +436,14 @@ Partial Public Class mainForm
     End Sub
     Private Sub mainForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ' Minimising hides the form so the app lives in the tray only. The window state is still
-        ' stored, including Minimized.
+        ' stored, including Minimized. Nothing is stored before the window exists (see Move).
+        If Not Me.Created Then Exit Sub
         If Me.WindowState = FormWindowState.Minimized Then
             Me.Hide()
         Else
             ' Under Mono, Restore's Show raises Resize while still minimised and so hides the form
             ' again; the Normal state that follows shows it for good.
-            If Not Me.Visible AndAlso Me.Created Then Me.Show()
+            If Not Me.Visible Then Me.Show()
             My.Settings.MainFormLeft = Me.Left
             My.Settings.MainFormTop = Me.Top
             My.Settings.MainFormHeight = Me.Height
@@ -489,7 +492,7 @@ Partial Public Class mainForm
         Dim frmHelp As New formBrowser()
         frmHelp.VisualStyle = Me.VisualStyle
         frmHelp.Show()
-        frmHelp.URL = New Uri(New Uri(Application.StartupPath & "/"), appHelp.HelpNamespace).ToString()
+        frmHelp.URL = New Uri(New Uri(AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c, "\"c) & "/"), appHelp.HelpNamespace).ToString()
     End Sub
 #End Region
     Private Sub mainForm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
