@@ -8,7 +8,7 @@ dotnet build WatchDog.sln -c Release -nologo -v q || { echo "0 passed, 1 failed"
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 passed=0; failed=0
 for dll in $(ls -d */*Tests/bin/Release/net48/*Tests.dll 2>/dev/null); do
-  out=$(mono "$runner" "$dll" -noshadow -parallel none 2>&1); echo "$out"
+  out=$(mono "$runner" "$dll" -noshadow -noappdomain -parallel none 2>&1); echo "$out"
   line=$(echo "$out" | grep -E 'Total: [0-9]+' | tail -1)
   total=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/'); fail=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')
   err=$(echo "$line" | sed -E 's/.*Errors: ([0-9]+).*/\1/')

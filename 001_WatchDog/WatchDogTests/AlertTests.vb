@@ -242,7 +242,7 @@ Public Class AlertTests
         Private ReadOnly proc As Process
 
         Public Sub New(ParamArray keys() As String)
-            Dim dir = AppDomain.CurrentDomain.BaseDirectory
+            Dim dir = IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location)
             Do Until File.Exists(Path.Combine(dir, "stubs/SMSGateway/sms_gateway.py"))
                 dir = Path.GetDirectoryName(dir.TrimEnd("/"c))
             Loop

@@ -9,7 +9,7 @@ Imports WatchDog
 Module TestDb
     Public Function Create() As String
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "wd" & Guid.NewGuid().ToString("N") & ".mdb")
-        Exec(path, File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "watchdog.sql")))
+        Exec(path, File.ReadAllText(IO.Path.Combine(IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location), "watchdog.sql")))
         Return path
     End Function
 

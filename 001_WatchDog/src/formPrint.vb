@@ -129,19 +129,13 @@ Public Class formPrint
         g.DrawString(maxText, font, Brushes.Black, area.Left - g.MeasureString(maxText, font).Width - 2, area.Top)
         g.DrawString("0", font, Brushes.Black, area.Left - g.MeasureString("0", font).Width - 2, area.Bottom - font.GetHeight(g))
         If count = 0 Then Return
-        ' The dates may come newest first, so the axis runs from the oldest to the newest.
-        Dim oldest As Date = _dates(0), newest As Date = _dates(0)
-        For i As Integer = 1 To count - 1
-            If _dates(i) < oldest Then oldest = _dates(i)
-            If _dates(i) > newest Then newest = _dates(i)
-        Next
-        g.DrawString(oldest.ToString(), font, Brushes.Black, area.Left, area.Bottom + 2)
-        Dim lastText As String = newest.ToString()
+        g.DrawString(_dates(0).ToString(), font, Brushes.Black, area.Left, area.Bottom + 2)
+        Dim lastText As String = _dates(count - 1).ToString()
         g.DrawString(lastText, font, Brushes.Black, area.Right - g.MeasureString(lastText, font).Width, area.Bottom + 2)
 
         ' Points are placed by time, so uneven gaps between checks show as such.
-        Dim first As Double = oldest.ToOADate()
-        Dim span As Double = Math.Max(newest.ToOADate() - first, 0.000001)
+        Dim first As Double = _dates(0).ToOADate()
+        Dim span As Double = Math.Max(_dates(count - 1).ToOADate() - first, 0.000001)
         Dim reply(count - 1), load(count - 1) As PointF
         For i As Integer = 0 To count - 1
             Dim x As Single = CSng(area.Left + If(count = 1, area.Width / 2, (_dates(i).ToOADate() - first) / span * area.Width))

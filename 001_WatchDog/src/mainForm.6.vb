@@ -492,7 +492,7 @@ Partial Public Class mainForm
         Dim frmHelp As New formBrowser()
         frmHelp.VisualStyle = Me.VisualStyle
         frmHelp.Show()
-        frmHelp.URL = New Uri(New Uri(AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c, "\"c) & "/"), appHelp.HelpNamespace).ToString()
+        frmHelp.URL = New Uri(New Uri(Reflection.Assembly.GetExecutingAssembly().Location), appHelp.HelpNamespace).ToString()
     End Sub
 #End Region
     Private Sub mainForm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
