@@ -311,11 +311,8 @@ Partial Public Class mainForm
             End If
         End With
 
-        If selected Then
-        Else
-            Me.buttonStartSelectedMonitor.Enabled = False
-            Me.buttonStopSelectedMonitor.Enabled = False
-        End If
+        Me.buttonStartSelectedMonitor.Enabled = selected
+        Me.buttonStopSelectedMonitor.Enabled = selected
 
         Me.buttonDeleteMonitor.Enabled = selected
         Me.buttonEditMonitor.Enabled = selected

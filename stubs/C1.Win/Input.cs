@@ -74,6 +74,8 @@ namespace C1.Win.C1Input
         public Type DataType { get; set; } = typeof(decimal);
         public FormatTypeEnum FormatType { get; set; }
         public PostValidation PostValidation { get; } = new PostValidation();
+        // Kept, not applied: Mono draws no text in a right-aligned NumericUpDown.
+        public new HorizontalAlignment TextAlign { get; set; }
         public new object Value
         {
             get { return Convert.ChangeType(base.Value, DataType ?? typeof(decimal)); }
