@@ -174,6 +174,8 @@ namespace C1.Win.C1FlexGrid
             get => data != null ? (g.BoundStyles.TryGetValue(data, out CellStyle s) ? s : null) : style;
             set
             {
+                // Set from a worker thread (e.g. a work queue's state event): applied on the grid's thread.
+                if (g.InvokeRequired) { g.BeginInvoke((Action)(() => Style = value)); return; }
                 if (data != null) g.BoundStyles[data] = value; else style = value;
                 g.Repaint();
             }
@@ -458,7 +460,9 @@ namespace C1.Win.C1FlexGrid
 
         void OnListChanged(object sender, ListChangedEventArgs e)
         {
-            if (e.ListChangedType == ListChangedType.Reset) BoundStyles.Clear();
+            // A reset also follows AcceptChanges (Update): styles stay with the rows still in the table.
+            if (e.ListChangedType == ListChangedType.Reset)
+                foreach (var r in BoundStyles.Keys.Where(r => r.RowState == DataRowState.Detached).ToList()) BoundStyles.Remove(r);
             if (e.ListChangedType == ListChangedType.Reset || e.ListChangedType == ListChangedType.PropertyDescriptorAdded) AddBoundColumns();
             Sync();
         }

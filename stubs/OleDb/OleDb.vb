@@ -225,25 +225,37 @@ Namespace Global.System.Data.OleDb
     End Class
 
     ' Reads SQLite rows and gives values as Jet does: integers as Int32 (Jet's Long Integer and
-    ' AutoNumber), and dates from untyped expressions such as Max(dtCreated) as DateTime.
+    ' AutoNumber), and dates from untyped expressions such as Max(dtCreated) as DateTime. The rows are
+    ' read at once and the SQLite reader closed, so an open reader holds no lock (Jet's readers block
+    ' no writer; a SQLite reader left open would block the program's next write on the same thread).
     Public Class OleDbDataReader
         Inherits DbDataReader
-        Private ReadOnly _r As DbDataReader
+        Private ReadOnly _names As New List(Of String), _types As New List(Of String), _fieldTypes As New List(Of Type)
+        Private ReadOnly _rows As New List(Of Object())
+        Private _at As Integer = -1, _closed As Boolean
 
-        Friend Sub New(reader As DbDataReader)
-            _r = reader
+        Friend Sub New(r As DbDataReader)
+            For i As Integer = 0 To r.FieldCount - 1
+                _names.Add(r.GetName(i)) : _types.Add(r.GetDataTypeName(i)) : _fieldTypes.Add(r.GetFieldType(i))
+            Next
+            While r.Read()
+                Dim row(r.FieldCount - 1) As Object
+                r.GetValues(row)
+                _rows.Add(row)
+            End While
+            r.Close()
         End Sub
 
         Public Overrides Function GetValue(ordinal As Integer) As Object
-            Dim v As Object = _r.GetValue(ordinal)
+            Dim v As Object = _rows(_at)(ordinal)
             If TypeOf v Is Long AndAlso CLng(v) >= Integer.MinValue AndAlso CLng(v) <= Integer.MaxValue Then Return CInt(v)
-            If TypeOf v Is String AndAlso _r.GetDataTypeName(ordinal) = "" AndAlso Regex.IsMatch(CStr(v), "^\d{4}-\d\d-\d\d \d\d:\d\d:\d\d(\.\d+)?$") Then
+            If TypeOf v Is String AndAlso _types(ordinal) = "" AndAlso Regex.IsMatch(CStr(v), "^\d{4}-\d\d-\d\d \d\d:\d\d:\d\d(\.\d+)?$") Then
                 Return DateTime.Parse(CStr(v), Globalization.CultureInfo.InvariantCulture)
             End If
             Return v
         End Function
         Public Overrides Function GetFieldType(ordinal As Integer) As Type
-            Dim t As Type = _r.GetFieldType(ordinal)
+            Dim t As Type = _fieldTypes(ordinal)
             Return If(t Is GetType(Long), GetType(Integer), t)
         End Function
         Public Overrides Function GetValues(values() As Object) As Integer
@@ -265,52 +277,53 @@ Namespace Global.System.Data.OleDb
         End Property
         Public Overrides ReadOnly Property Depth As Integer
             Get
-                Return _r.Depth
+                Return 0
             End Get
         End Property
         Public Overrides ReadOnly Property FieldCount As Integer
             Get
-                Return _r.FieldCount
+                Return _names.Count
             End Get
         End Property
         Public Overrides ReadOnly Property HasRows As Boolean
             Get
-                Return _r.HasRows
+                Return _rows.Count > 0
             End Get
         End Property
         Public Overrides ReadOnly Property IsClosed As Boolean
             Get
-                Return _r.IsClosed
+                Return _closed
             End Get
         End Property
         Public Overrides ReadOnly Property RecordsAffected As Integer
             Get
-                Return _r.RecordsAffected
+                Return -1
             End Get
         End Property
         Public Overrides Sub Close()
-            _r.Close()
+            _closed = True
         End Sub
         Public Overrides Function Read() As Boolean
-            Return _r.Read()
+            _at += 1
+            Return _at < _rows.Count
         End Function
         Public Overrides Function NextResult() As Boolean
-            Return _r.NextResult()
+            Return False
         End Function
         Public Overrides Function IsDBNull(ordinal As Integer) As Boolean
-            Return _r.IsDBNull(ordinal)
+            Return TypeOf _rows(_at)(ordinal) Is DBNull
         End Function
         Public Overrides Function GetName(ordinal As Integer) As String
-            Return _r.GetName(ordinal)
+            Return _names(ordinal)
         End Function
         Public Overrides Function GetOrdinal(name As String) As Integer
-            Return _r.GetOrdinal(name)
+            Return _names.FindIndex(Function(n) String.Equals(n, name, StringComparison.OrdinalIgnoreCase))
         End Function
         Public Overrides Function GetDataTypeName(ordinal As Integer) As String
-            Return _r.GetDataTypeName(ordinal)
+            Return _types(ordinal)
         End Function
         Public Overrides Function GetSchemaTable() As DataTable
-            Return _r.GetSchemaTable()
+            Throw New NotSupportedException()
         End Function
         Public Overrides Function GetEnumerator() As IEnumerator
             Return New DbEnumerator(Me)
@@ -337,7 +350,7 @@ Namespace Global.System.Data.OleDb
             Return CSng(GetValue(ordinal))
         End Function
         Public Overrides Function GetGuid(ordinal As Integer) As Guid
-            Return _r.GetGuid(ordinal)
+            Return CType(GetValue(ordinal), Guid)
         End Function
         Public Overrides Function GetInt16(ordinal As Integer) As Short
             Return CShort(GetValue(ordinal))
@@ -352,10 +365,10 @@ Namespace Global.System.Data.OleDb
             Return CStr(GetValue(ordinal))
         End Function
         Public Overrides Function GetBytes(ordinal As Integer, dataOffset As Long, buffer() As Byte, bufferOffset As Integer, length As Integer) As Long
-            Return _r.GetBytes(ordinal, dataOffset, buffer, bufferOffset, length)
+            Throw New NotSupportedException()
         End Function
         Public Overrides Function GetChars(ordinal As Integer, dataOffset As Long, buffer() As Char, bufferOffset As Integer, length As Integer) As Long
-            Return _r.GetChars(ordinal, dataOffset, buffer, bufferOffset, length)
+            Throw New NotSupportedException()
         End Function
     End Class
 
