@@ -372,6 +372,8 @@ namespace C1.Win.C1FlexGrid
         // First row from rowStart whose cell in col shows the value (whole text, or its start when not fullMatch).
         public int FindRow(object value, int rowStart, int col, bool caseSensitive, bool fullMatch, bool wrap)
         {
+            // Called from a worker thread (a work queue's state event): looked up on the grid's thread.
+            if (InvokeRequired) return (int)Invoke((Func<int>)(() => FindRow(value, rowStart, col, caseSensitive, fullMatch, wrap)));
             string s = Convert.ToString(value);
             var cmp = caseSensitive ? StringComparison.Ordinal : StringComparison.OrdinalIgnoreCase;
             Func<int, bool> match = i =>
