@@ -168,6 +168,25 @@ Public Class MonitoringTests
 
             Assert.Equal("page", shown)
             Assert.Equal(1L, TestDb.Exec(db, "SELECT count(*) FROM MonitorResponses WHERE RequestID = ?", id))
+            pages.Close()
+        Finally
+            TestDb.CloseMainForm(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub APageWithoutAContentTypeIsNotViewable()
+        Dim db = TestDb.Create()
+        Dim id = TestDb.AddMonitor(db, "ftp listing", "ftp://127.0.0.1:9/", 2, 9)
+        TestDb.Exec(db, "INSERT INTO Pages (RequestID, DataType, DataLength, Data) VALUES (?, '', 0, ?)", id, New Byte() {})
+        Dim f = TestDb.OpenMainForm(db)
+        Try
+            Dim pages = OpenContentChanges(f)
+            pages.gridPages.Row = 1
+            TestDb.AnswerMessageBox(DialogResult.OK)
+            GetType(formPages).GetMethod("gridPages_MouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(pages, {Nothing, Nothing})
+            Assert.Empty(Application.OpenForms.OfType(Of formBrowser)())
+            pages.Close()
         Finally
             TestDb.CloseMainForm(f)
         End Try
@@ -177,7 +196,7 @@ Public Class MonitoringTests
     Private Shared Function OpenContentChanges(ByVal f As mainForm) As formPages
         f.buttonContentChanges.Pressed = True
         GetType(mainForm).GetMethod("buttonContentChanges_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
-        Return Application.OpenForms.OfType(Of formPages)().Single()
+        Return Application.OpenForms.OfType(Of formPages)().Single(Function(p) p.MainForm Is f)
     End Function
 
     ''' <summary>Makes the monitors' rules due and takes them as the background server does.</summary>

@@ -206,7 +206,7 @@ Public Class formPages
         If gridPages.Row > 0 Then
             Dim _type As String = CStr(gridPages.Rows(gridPages.Row)("ContentType"))
 
-            If _type.Substring(0, 4).ToLower.CompareTo("text") = 0 Then
+            If _type.ToLower.StartsWith("text") Then
                 ' text - show it
                 ShowPage(CInt(gridPages.Rows(gridPages.Row)(0)))
             Else
