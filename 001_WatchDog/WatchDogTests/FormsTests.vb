@@ -30,7 +30,8 @@ Public Class FormsTests
         WatchDog.My.MySettings.Default.SMTPServerName = ""
         WatchDog.My.MySettings.Default.EmailErrorInformed = False
         ' Each dialog the start brings up is cancelled as it appears; their kinds are noted in order.
-        Dim seen As New List(Of Form)
+        Dim seen As New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+        Dim before As Integer = seen.Count
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
                                For Each frm As Form In Application.OpenForms
@@ -46,7 +47,7 @@ Public Class FormsTests
         Application.DoEvents()
         t.Stop()
         Try
-            Assert.Equal({"MessageBoxForm", "formEmailSettings"}, seen.Select(Function(x) x.GetType().Name))
+            Assert.Equal({"MessageBoxForm", "formEmailSettings"}, seen.Skip(before).Select(Function(x) x.GetType().Name))
             Assert.True(WatchDog.My.MySettings.Default.EmailErrorInformed)
         Finally
             TestDb.CloseMainForm(f)
