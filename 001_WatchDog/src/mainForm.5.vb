@@ -202,8 +202,8 @@ Partial Public Class mainForm
             smtpAuthUser = Nothing
             smtpAuthPassword = Nothing
         End If
-        ' SERVICE_RESTORED and SEND_ALERT_ERROR use the configured templates. Every other status sends its own
-        ' description as both subject and body.
+        ' SERVICE_RESTORED and SEND_ALERT_ERROR use the configured templates. Every other status
+        ' sends its own description as both subject and body.
         emailAddress = rule.Email
         If response.StatusCode = StatusCode.SERVICE_RESTORED Then
             subject = rule.EmailTextUp
