@@ -142,6 +142,11 @@ Public Class MonitorEditTests
             Assert.Equal("ftp|11", TestDb.Exec(db, left, kept, kept))
             Assert.Equal(2, f.gridMonitors.Rows.Count)
             Assert.Equal("ftp", f.gridMonitors.Rows(1)("Name"))
+            f.gridMonitors.Row = 1
+            TestDb.AnswerMessageBox(DialogResult.Yes)
+            Run(f, "DeleteMonitor")
+            WaitFor(Function() f.gridMonitors.Rows.Count = 1)
+            Assert.DoesNotContain({f.buttonEditMonitor, f.buttonDeleteMonitor, f.buttonStartSelectedMonitor, f.buttonStopSelectedMonitor}, Function(b) b.Enabled)
         Finally
             TestDb.CloseMainForm(f)
         End Try

@@ -1,7 +1,7 @@
 // Calls the libraries' parts that WatchDog itself does not call: MonitorCommander against the monitor
 // service, MonitorRequest / MonitorRule persistence, Security (Blowfish), Archivers (GZip), HTTPClient.
 // Usage: LibrariesExample.exe PORT MONITOR_DB SERVER_DB   (the monitor service runs on 127.0.0.1:PORT
-// with MONITOR_DB; SERVER_DB is made from schema.sql when missing).
+// with MONITOR_DB; both databases are made from schema.sql when missing or empty).
 extern alias zc;
 using System;
 using System.IO;
@@ -27,6 +27,7 @@ static class Program
 		Console.WriteLine("INR rule: " + commander.SendData(ZALTETIXCommand.InsertRule(rule)));
 		Console.WriteLine("Unknown command XYZ: " + commander.SendData("XYZ\t1"));
 		commander.Disconnect();
+		MonitorService.CreateDatabase(args[1]);
 		using (SqlConnection monitorDb = new SqlConnection("Data Source=" + args[1])) {
 			monitorDb.Open();
 			MonitorRequest storedRequest = new MonitorRequest();

@@ -244,7 +244,7 @@ namespace C1.Win.C1FlexGrid
         internal readonly Dictionary<DataRow, CellStyle> BoundStyles = new Dictionary<DataRow, CellStyle>();
         C1ExpressTable table;
         object dataSource;
-        int row = -1, col = -1;
+        int row = -1, col = -1, dataRowAt = -1;
         bool syncing, redraw = true, extendLastCol;
         string columnInfo, styleInfo;
         HighLightEnum highLight;
@@ -512,10 +512,11 @@ namespace C1.Win.C1FlexGrid
         // data rows (e.g. Row = 0, the header) counts as "no row".
         void SetRowCol(int r, int c)
         {
-            Func<int, int> dataRow = x => x >= Rows.Fixed && x < Rows.Count ? x : -1;
-            bool moved = dataRow(r) != dataRow(row) || c != col;
+            int now = r >= Rows.Fixed && r < Rows.Count ? r : -1;
+            bool moved = now != dataRowAt || c != col;
             row = r;
             col = c;
+            dataRowAt = now;
             if (!moved) return;
             if (table != null) table.Position = r >= Rows.Fixed ? r - Rows.Fixed : -1;
             RowColChange?.Invoke(this, EventArgs.Empty);

@@ -2,7 +2,7 @@
 // Listens on 127.0.0.1 (port from the command line, default 8910), sends a greeting, reads the
 // ZALTETIXCommand raw commands (INS, UPD, DEL, INR, UPR, DER, URG), stores requests and rules in its
 // monitor database (an SQLite file from the command line, made from the library's schema.sql when
-// missing) with the library's own monitor-DB calls, answers "+OK" or "-ERR ...", and closes on BYE.
+// missing or empty) with the library's own monitor-DB calls, answers "+OK" or "-ERR ...", and closes on BYE.
 extern alias zc;
 using System;
 using System.Collections.Generic;
@@ -44,7 +44,7 @@ public static class MonitorService
 
 	public static void CreateDatabase(string db)
 	{
-		if (File.Exists(db)) return;
+		if (File.Exists(db) && new FileInfo(db).Length > 0) return;
 		using (StreamReader schema = new StreamReader(typeof(MonitorService).Assembly.GetManifestResourceStream("schema.sql")))
 		using (SqlConnection c = new SqlConnection("Data Source=" + db)) {
 			c.Open();
