@@ -2,7 +2,8 @@
 // Listens on 127.0.0.1 (port from the command line, default 8910), sends a greeting, reads the
 // ZALTETIXCommand raw commands (INS, UPD, DEL, INR, UPR, DER, URG), stores requests and rules in its
 // monitor database (an SQLite file from the command line, made from the library's schema.sql when
-// missing or empty) with the library's own monitor-DB calls, answers "+OK" or "-ERR ...", and closes on BYE.
+// missing or empty) with the library's own monitor-DB calls, answers "+OK" or "-ERR ...", and closes
+// on BYE.
 extern alias zc;
 using System;
 using System.Collections.Generic;
