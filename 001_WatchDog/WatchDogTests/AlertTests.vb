@@ -77,11 +77,29 @@ Public Class AlertTests
     End Sub
 
     <Fact>
-    Public Sub SendEmailAlertReturnsTheServersRefusal()
+    Public Sub SendEmailAlertReturnsTheServersRefusalAndAMalformedAddress()
         Using smtp As New SmtpListener(True)
             Dim result = CAlerter.SendEmailAlert("wd@example.com", "nobody@example.com", "s", "m", "127.0.0.1", smtp.Port, Nothing, Nothing)
             Assert.StartsWith("SmtpException: ", result)
+            Assert.StartsWith("FormatException: ", CAlerter.SendEmailAlert("wd@example.com", "no address", "s", "m", "127.0.0.1", smtp.Port, Nothing, Nothing))
             Assert.Empty(smtp.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SmsAlertReportsAGatewayCodeItDoesNotKnowAsAnError()
+        Dim port = FreePort()
+        Using http As New HttpListener()
+            http.Prefixes.Add("http://127.0.0.1:" & port & "/")
+            http.Start()
+            http.BeginGetContext(Sub(ar)
+                                     Dim c = http.EndGetContext(ar)
+                                     Dim body = Text.Encoding.ASCII.GetBytes("9" & vbCrLf)
+                                     c.Response.OutputStream.Write(body, 0, body.Length)
+                                     c.Response.Close()
+                                 End Sub, Nothing)
+            WatchDog.My.MySettings.Default.SMSAPIUrl = "http://127.0.0.1:" & port & "/"
+            Assert.Equal("Unknown error", CAlerter.SendSMSAlert("+15550123", "hi", {New SMSAPI.SMSKey("ABCD-1234", 5)}))
         End Using
     End Sub
 

@@ -71,6 +71,8 @@ Public Class MonitorEditTests
             ' The https branch enables content checking; an unregistered copy keeps it off.
             d.Protocol = MonitorProtocol.HTTPS
             Assert.False(d.chkCheckContent.Enabled)
+            d.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2007Silver
+            Assert.Equal(d.BackColor, d.groupCheckContent.BackColor)
         End Using
     End Sub
 

@@ -179,6 +179,8 @@ Public Class ReportTests
                 Assert.Contains("some options are disabled", about.labelInfo.Text)
             End Using
             Using register As New formRegister()
+                register.VisualStyle = C1.Win.C1Ribbon.VisualStyle.Office2007
+                Assert.Equal(register.txtRegistrationName.ForeColor, register.lblKey.ForeColor)
                 register.txtRegistrationName.Text = "Tester"
                 register.txtKey.Text = "ABCD-1234-EFGH"
                 TestDb.AnswerMessageBox(DialogResult.OK)

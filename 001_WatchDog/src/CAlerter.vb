@@ -42,6 +42,10 @@ Public Class CAlerter
 
             cResult = MLString.ml_string(177, "SmtpException: ") & oEx.Message
 
+        Catch oEx As FormatException
+
+            cResult = MLString.ml_string(312, "FormatException: ") & oEx.Message
+
         End Try
 
         Return cResult
@@ -82,6 +86,8 @@ Public Class CAlerter
                 cResult = ""
             Case SMSAPI.SMSResponseCode.SendError
                 cResult = MLString.ml_string(187, "Send error")
+            Case Else
+                cResult = MLString.ml_string(183, "Unknown error")
         End Select
 
         Return cResult

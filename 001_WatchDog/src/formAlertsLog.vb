@@ -102,6 +102,10 @@ Public Class formAlertsLog
                     _cmd.Parameters.Add(_param)
                 Else
                     Dim _cmdSrv As SqlClient.SqlCommand = TryCast(_cmd, SqlClient.SqlCommand)
+                    _cmdSrv.CommandText = "SELECT AlertsLog.dtCreated, AlertsLog.AlertType, MonitorRequests.Name, MonitorResponses.StatusCode, AlertsLog.AlertError FROM MonitorRequests, MonitorResponses INNER JOIN AlertsLog ON MonitorResponses.ID = AlertsLog.FK_ResponseID WHERE MonitorRequests.ID = AlertsLog.FK_RequestID AND MonitorRequests.ID = @ID"
+                    _cmdSrv.Parameters.Clear()
+                    _cmdSrv.Parameters.Add(New SqlClient.SqlParameter("@ID", SqlDbType.Int))
+                    _cmdSrv.Parameters("@ID").Value = _id
                 End If
 
                 _reader = _cmd.ExecuteReader

@@ -206,6 +206,7 @@ Public Class formAvailability
         loadTime.Values.Clear()
         ' Without a connection both series stay cleared and no query runs.
         If _cmd Is Nothing Or _cnn Is Nothing Then Exit Sub
+        _cmd.Parameters.Clear()
         If TypeOf (_cmd) Is System.Data.OleDb.OleDbCommand Then
             ' OleDb binds "?" markers by position, not by name. The Add calls must stay in the
             ' same order as the markers; the names are used only to look the parameters up below.
@@ -215,6 +216,11 @@ Public Class formAvailability
             _cmd.Parameters.Add(New System.Data.OleDb.OleDbParameter("@StartDate", System.Data.OleDb.OleDbType.Date))
             _cmd.Parameters.Add(New System.Data.OleDb.OleDbParameter("@EndDate", System.Data.OleDb.OleDbType.Date))
         ElseIf TypeOf (_cmd) Is System.Data.SqlClient.SqlCommand Then
+            _cmd.CommandText = "SELECT TOP 40 LoadTime, ReplyTime, dtCreated FROM MonitorResponses WHERE RequestID = @RequestID " & _
+                 "AND dtCreated >= @StartDate AND dtCreated <= @EndDate ORDER BY dtCreated DESC"
+            _cmd.Parameters.Add(New System.Data.SqlClient.SqlParameter("@RequestID", SqlDbType.Int))
+            _cmd.Parameters.Add(New System.Data.SqlClient.SqlParameter("@StartDate", SqlDbType.DateTime))
+            _cmd.Parameters.Add(New System.Data.SqlClient.SqlParameter("@EndDate", SqlDbType.DateTime))
         End If
         _cmd.Parameters("@RequestID").Value = _id
         _cmd.Parameters("@StartDate").Value = txtStartDate.Value
@@ -304,6 +310,7 @@ Public Class formAvailability
         success = 0
         failed = 0
         If _cmd Is Nothing Or _cnn Is Nothing Then Exit Sub
+        _cmd.Parameters.Clear()
         If TypeOf (_cmd) Is System.Data.OleDb.OleDbCommand Then
             _cmd.CommandText = "SELECT StatusCode, COUNT(ID) FROM MonitorResponses WHERE RequestID = ? " & _
                     "AND dtCreated >= ? AND dtCreated <= ? GROUP BY StatusCode"
@@ -311,8 +318,8 @@ Public Class formAvailability
             _cmd.Parameters.Add(New System.Data.OleDb.OleDbParameter("@StartDate", System.Data.OleDb.OleDbType.Date))
             _cmd.Parameters.Add(New System.Data.OleDb.OleDbParameter("@EndDate", System.Data.OleDb.OleDbType.Date))
         ElseIf TypeOf (_cmd) Is System.Data.SqlClient.SqlCommand Then
-            _cmd.CommandText = "SELECT StatusCode, COUNT(ID) FROM MonitorResponses WHERE RequestID = ? " & _
-                    "AND dtCreated >= ? AND dtCreated <= ? GROUP BY StatusCode"
+            _cmd.CommandText = "SELECT StatusCode, COUNT(ID) FROM MonitorResponses WHERE RequestID = @RequestID " & _
+                    "AND dtCreated >= @StartDate AND dtCreated <= @EndDate GROUP BY StatusCode"
             _cmd.Parameters.Add(New System.Data.SqlClient.SqlParameter("@RequestID", SqlDbType.Int))
             _cmd.Parameters.Add(New System.Data.SqlClient.SqlParameter("@StartDate", SqlDbType.DateTime))
             _cmd.Parameters.Add(New System.Data.SqlClient.SqlParameter("@EndDate", SqlDbType.DateTime))
@@ -377,13 +384,14 @@ Public Class formAvailability
                 ' date range.
                 .Rows.Count = 16
                 If Not _cmd Is Nothing And Not _cnn Is Nothing Then
+                    _cmd.Parameters.Clear()
                     If TypeOf (_cmd) Is System.Data.OleDb.OleDbCommand Then
                         _cmd.CommandText = "SELECT Name, Protocol, URL, Port, Hoster " & _
                             "FROM MonitorRequests WHERE ID = ?"
                         _cmd.Parameters.Add(New System.Data.OleDb.OleDbParameter("@RequestID", System.Data.OleDb.OleDbType.Integer))
                     ElseIf TypeOf (_cmd) Is System.Data.SqlClient.SqlCommand Then
                         _cmd.CommandText = "SELECT Name, Protocol, URL, Port, Hoster " & _
-                            "FROM MonitorRequests WHERE ID = ?"
+                            "FROM MonitorRequests WHERE ID = @RequestID"
                         _cmd.Parameters.Add(New System.Data.SqlClient.SqlParameter("@RequestID", SqlDbType.Int))
                     End If
                     _cmd.Parameters("@RequestID").Value = _id
@@ -405,6 +413,7 @@ Public Class formAvailability
                     myDR.Close()
                     myDR = Nothing
 
+                    _cmd.Parameters.Clear()
                     If TypeOf (_cmd) Is System.Data.OleDb.OleDbCommand Then
                         _cmd.CommandText = "SELECT StatusCode, ReplyTime FROM MonitorResponses" & _
                              " WHERE RequestID = ? AND dtCreated >= ? AND dtCreated <= ?"
@@ -413,10 +422,10 @@ Public Class formAvailability
                         _cmd.Parameters.Add(New System.Data.OleDb.OleDbParameter("@EndDate", System.Data.OleDb.OleDbType.Date))
                     ElseIf TypeOf (_cmd) Is System.Data.SqlClient.SqlCommand Then
                         _cmd.CommandText = "SELECT StatusCode, ReplyTime FROM MonitorResponses" & _
-                             " WHERE RequestID = ? AND dtCreated >= ? AND dtCreated <= ?"
+                             " WHERE RequestID = @RequestID AND dtCreated >= @StartDate AND dtCreated <= @EndDate"
                         _cmd.Parameters.Add(New System.Data.SqlClient.SqlParameter("@RequestID", SqlDbType.Int))
-                        _cmd.Parameters.Add(New System.Data.OleDb.OleDbParameter("@StartDate", SqlDbType.DateTime))
-                        _cmd.Parameters.Add(New System.Data.OleDb.OleDbParameter("@EndDate", SqlDbType.DateTime))
+                        _cmd.Parameters.Add(New System.Data.SqlClient.SqlParameter("@StartDate", SqlDbType.DateTime))
+                        _cmd.Parameters.Add(New System.Data.SqlClient.SqlParameter("@EndDate", SqlDbType.DateTime))
                     End If
                     _cmd.Parameters("@RequestID").Value = _id
                     _cmd.Parameters("@StartDate").Value = txtStartDate.Value

@@ -605,7 +605,7 @@ Public Class formEditMonitor
                 Me.buttonCancel.VisualStyle = C1.Win.C1Input.VisualStyle.Office2007Blue
 
                 clrText = Me.txtName.ForeColor
-                clrBackground = Me.ForeColor
+                clrBackground = Me.BackColor
             Case C1.Win.C1Ribbon.VisualStyle.Office2007Silver
                 Me.txtName.VisualStyle = C1.Win.C1Input.VisualStyle.Office2007Silver
                 Me.txtURL.VisualStyle = C1.Win.C1Input.VisualStyle.Office2007Silver
@@ -622,7 +622,7 @@ Public Class formEditMonitor
                 Me.buttonOk.VisualStyle = C1.Win.C1Input.VisualStyle.Office2007Silver
                 Me.buttonCancel.VisualStyle = C1.Win.C1Input.VisualStyle.Office2007Silver
                 clrText = Me.txtName.ForeColor
-                clrBackground = Me.ForeColor
+                clrBackground = Me.BackColor
         End Select
         lblName.ForeColor = clrText
         lblHost.ForeColor = clrText

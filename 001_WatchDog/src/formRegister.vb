@@ -18,7 +18,7 @@ Public Class formRegister
                 txtKey.VisualStyle = C1.Win.C1Input.VisualStyle.Office2007
                 buttonOk.VisualStyle = C1.Win.C1Input.VisualStyle.Office2007
                 buttonCancel.VisualStyle = C1.Win.C1Input.VisualStyle.Office2007
-                foreColor = txtRegistrationName.BackColor
+                foreColor = txtRegistrationName.ForeColor
             Case C1.Win.C1Ribbon.VisualStyle.System
                 txtRegistrationName.VisualStyle = C1.Win.C1Input.VisualStyle.System
                 txtEmail.VisualStyle = C1.Win.C1Input.VisualStyle.System

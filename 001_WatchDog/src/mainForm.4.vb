@@ -137,12 +137,12 @@ Partial Public Class mainForm
     End Sub
 
     Private Sub buttonStartSelectedMonitor_Click(ByVal sender As Object, ByVal e As EventArgs) Handles buttonStartSelectedMonitor.Click
-        ' Uses the ID of the grid's current row with no check that the cursor is on a data row.
-        Me.startMonitor(CInt(Me.gridMonitors.Rows(Me.gridMonitors.Row)("ID")))
+        ' Only a data row, below the fixed rows and inside the row count, has an ID to start.
+        If Me.gridMonitors.Row < Me.gridMonitors.Rows.Count And Me.gridMonitors.Row >= Me.gridMonitors.Rows.Fixed Then Me.startMonitor(CInt(Me.gridMonitors.Rows(Me.gridMonitors.Row)("ID")))
     End Sub
 
     Private Sub buttonStopSelectedMonitor_Click(ByVal sender As Object, ByVal e As EventArgs) Handles buttonStopSelectedMonitor.Click
-        Me.stopMonitor(CInt(Me.gridMonitors.Rows(Me.gridMonitors.Row)("ID")))
+        If Me.gridMonitors.Row < Me.gridMonitors.Rows.Count And Me.gridMonitors.Row >= Me.gridMonitors.Rows.Fixed Then Me.stopMonitor(CInt(Me.gridMonitors.Rows(Me.gridMonitors.Row)("ID")))
     End Sub
 
     Private Sub AddMonitor()
@@ -299,7 +299,8 @@ Partial Public Class mainForm
 
             cmd.Connection.Open()
 
-            reader = cmd.ExecuteReader()
+            ' Closing the reader closes the connection opened above too.
+            reader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
             If reader.HasRows Then
                 While reader.Read
                     ' Columns are read by position from the getRequests result, so its column

@@ -109,8 +109,8 @@ Partial Public Class mainForm
 
 
     'Win32 API calls required for restoring and maximizing an application
-    Public Declare Function OpenIcon Lib "user32" (ByVal hwnd As Long) As Long
-    Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As Long) As Long
+    Public Declare Function OpenIcon Lib "user32" (ByVal hwnd As IntPtr) As Integer
+    Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Integer
 
 #Region " Private size constants for thread pool "
     ''' <summary>
