@@ -25,4 +25,8 @@ Partial Public Class formAbout
 		ml_UpdateControls()
 		AddHandler MlRuntime.MlRuntime.LanguageChanged, AddressOf ml_UpdateControls
 	End Sub
+
+	Private Sub formAbout_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+		RemoveHandler MlRuntime.MlRuntime.LanguageChanged, AddressOf ml_UpdateControls
+	End Sub
 End Class

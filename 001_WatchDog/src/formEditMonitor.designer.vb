@@ -304,7 +304,7 @@ Partial Class formEditMonitor
         Me.txtPort.Location = New System.Drawing.Point(79, 93)
         Me.txtPort.Name = "txtPort"
         Me.txtPort.PostValidation.AllowDbNull = False
-        Me.txtPort.PostValidation.Intervals.AddRange(New C1.Win.C1Input.ValueInterval() {New C1.Win.C1Input.ValueInterval(CType(1, Long), CType(65536, Long), True, True)})
+        Me.txtPort.PostValidation.Intervals.AddRange(New C1.Win.C1Input.ValueInterval() {New C1.Win.C1Input.ValueInterval(CType(1, Long), CType(65535, Long), True, True)})
         Me.txtPort.Size = New System.Drawing.Size(134, 19)
         Me.txtPort.TabIndex = 9
         Me.txtPort.Tag = Nothing

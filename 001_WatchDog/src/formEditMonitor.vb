@@ -396,6 +396,7 @@ Public Class formEditMonitor
                 StoreRule(f, rule)
                 UpdateRulesGrid()
             End If
+            f.Dispose()
         End If
 
     End Sub

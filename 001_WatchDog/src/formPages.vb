@@ -95,7 +95,7 @@ Public Class formPages
             gridPages.AutoSizeRows()
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, My.Application.Info.ProductName)
         Finally
             If _rd IsNot Nothing Then
                 _rd.Close()

@@ -91,6 +91,7 @@ Public Class formSMSSettings
             _navagation.Close()
             _navagation = Nothing
         End If
+        RemoveHandler MlRuntime.MlRuntime.LanguageChanged, AddressOf Me.ml_UpdateControls
     End Sub
 
     Private Sub formSMSSettings_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load

@@ -60,9 +60,9 @@ Public Class frmTestAddress
     End Sub
 
     Private Sub frmTestAddress_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Load runs when the form is first shown, so it replaces any value set through TestAddress
-        ' before then.
-        txtAddress.Text = My.Settings.TestEmailAddress
+        ' Load runs when the form is first shown; the saved address fills the box only when no
+        ' value was set through TestAddress before then.
+        If txtAddress.Text.Length = 0 Then txtAddress.Text = My.Settings.TestEmailAddress
     End Sub
 
     Private Sub ml_UpdateControls()

@@ -104,8 +104,11 @@ Partial Public Class mainForm
             ' rule.ID.
             Command.Parameters("@ID").Value = response.RuleID
             Command.Connection.Open()
-            Command.ExecuteNonQuery()
-            Command.Connection.Close()
+            Try
+                Command.ExecuteNonQuery()
+            Finally
+                Command.Connection.Close()
+            End Try
             Command = Nothing
 
             dr = dbResponses.DataTable.AddNew

@@ -412,6 +412,7 @@ Partial Public Class mainForm
             oCommand.Parameters("@ID").Value = id
             oCommand.ExecuteNonQuery()
         Catch x As Exception
+            MsgBox(x.Message, MsgBoxStyle.Exclamation, My.Application.Info.ProductName)
         Finally
             If Not oCommand Is Nothing Then
                 oCommand = Nothing
