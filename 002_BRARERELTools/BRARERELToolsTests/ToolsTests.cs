@@ -50,6 +50,20 @@ namespace BRARERELToolsTests
         }
 
         [Fact]
+        public void OutOfRangeNumbersGiveTheDefault()
+        {
+            Assert.Equal(7, Converters.ToInt("3000000000", 7));
+            Assert.Equal(3000000000L, Converters.ToLong("3000000000"));
+            Assert.Equal(2f, Converters.ToFloat("1e39", 2f));
+        }
+
+        [Fact]
+        public void DBNullLongGivesTheDefault()
+        {
+            Assert.Equal(9L, Converters.ToLong(DBNull.Value, 9));
+        }
+
+        [Fact]
         public void InvariantDatesRoundTrip()
         {
             DateTime dt = new DateTime(2024, 3, 9, 17, 5, 42);

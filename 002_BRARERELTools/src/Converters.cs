@@ -329,10 +329,10 @@ namespace BRAREREL.Tools
         /// <returns>Целое число</returns>
         public static int ToInt(object value, int defValue)
         {
-            // Validation uses the long range but the result is parsed as int, and both use the
-            // current culture.
-            if (IsInteger(value))
-                return int.Parse(value.ToString());
+            // Validation uses the long range, so a value outside the int range also gives the
+            // default. Both use the current culture.
+            if (IsInteger(value) && int.TryParse(value.ToString(), out int result))
+                return result;
             else 
                 return defValue;
         }
@@ -355,9 +355,9 @@ namespace BRAREREL.Tools
         /// <returns>Целое число</returns>
         public static long ToLong(object value, long defValue)
         {
-            // Only null gives the default. DBNull and non-numeric text are passed to long.Parse,
-            // which throws.
-            if (value != null)
+            // Null and DBNull give the default. Non-numeric text is passed to long.Parse, which
+            // throws.
+            if (value != null && !Convert.IsDBNull(value))
                 return long.Parse(value.ToString());
             else 
                 return defValue;
@@ -381,9 +381,10 @@ namespace BRAREREL.Tools
         /// <returns>Числовое значение</returns>
         public static float ToFloat(object value, float defValue)
         {
-            // Parsed with the current culture, the same as the check in IsNumeric.
-            if (IsNumeric(value))
-                return float.Parse(value.ToString());
+            // Parsed with the current culture, the same as the check in IsNumeric. A value
+            // outside the float range gives the default.
+            if (IsNumeric(value) && float.TryParse(value.ToString(), out float result))
+                return result;
             else 
                 return defValue;
         }
