@@ -14,7 +14,7 @@ namespace ZALTETIXCommonTests
         public readonly List<StatusCode> Saved = new List<StatusCode>();
         public readonly List<StatusCode> Alerts = new List<StatusCode>();
         public List<MonitoredItem> Items = new List<MonitoredItem>();
-        public int SaveDelay, Running, MaxRunning;
+        public int SaveDelay, Running, MaxRunning, FailLoads;
         public bool Fail;
 
         public int SaveResponse(MonitoredItem itm)
@@ -34,6 +34,7 @@ namespace ZALTETIXCommonTests
 
         public List<MonitoredItem> GetMonitoredItems()
         {
+            if (FailLoads-- > 0) throw new InvalidOperationException("database down");
             List<MonitoredItem> items = Items;
             Items = new List<MonitoredItem>();
             return items;
@@ -181,6 +182,24 @@ namespace ZALTETIXCommonTests
             Assert.Same(item, failedItem);
             Assert.Equal(WorkItemState.Failing, item.State);
             Assert.Equal("database down", error.Message);
+        }
+
+        [Fact]
+        public void AFailedLoadIsTriedAgain()
+        {
+            var ops = new RecordingOperations { FailLoads = 1 };
+            using (var open = new ScriptServer("hi", (l, s) => false))
+            {
+                MonitoredItem item = ops.Item(MonitorProtocol.CUSTOM, "127.0.0.1", open.Port, false, true, 1);
+                ops.Items.Add(item);
+                var server = new MonitorServer(ops, 50, 1, 1);
+                server.Start();
+                var watch = Stopwatch.StartNew();
+                while (item.State != WorkItemState.Completed && watch.ElapsedMilliseconds < 10000)
+                    Thread.Sleep(20);
+                server.Stop();
+                Assert.Equal(WorkItemState.Completed, item.State);
+            }
         }
     }
 }

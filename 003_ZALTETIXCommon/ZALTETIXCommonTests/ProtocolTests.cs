@@ -60,6 +60,9 @@ namespace ZALTETIXCommonTests
             MonitorResponse refused = httpMonitor.Check("http://127.0.0.1:" + ScriptServer.ClosedPort() + "/", "", "", false);
             Assert.Equal(StatusCode.ALERT_ERROR, refused.StatusCode);
             Assert.NotEqual("", refused.StatusDescription);
+            MonitorResponse malformed = httpMonitor.Check("127.0.0.1", "", "", false);
+            Assert.Equal(StatusCode.ALERT_ERROR, malformed.StatusCode);
+            Assert.NotEqual("", malformed.StatusDescription);
         }
     }
 

@@ -174,35 +174,40 @@ namespace ZALTETIX.Common
 
 			SqlDataReader reader = cmd.ExecuteReader();
 			
-			if (reader.Read())
+			try
 			{
-				int index = 0;
+				if (reader.Read())
+				{
+					int index = 0;
 
-				Clear();
-				ID				= id;
-				Modified		= Converters.ToDate(reader[index++]);					// Last modification date
-				Closed			= Converters.ToDate(reader[index++]);					// Close date (when exceed this date, request is removed from Server automatically)
-				Protocol		= (MonitorProtocol)Converters.ToInt(reader[index++]);	// Monitoring protocol
-				URL				= Converters.ToString(reader[index++]);					// URL to monitor.
-				Port			= Converters.ToInt(reader[index++]);						// IP port. 
-				UserName		= Converters.ToString(reader[index++]);					// User name for auth (if needed)
-				Password		= Converters.ToString(reader[index++]);					// User password for auth (if needed)
-				UsePassive		= Converters.ToBool(reader[index++]);					// Passive or active mode (if FTP)
-				HashCode		= Converters.ToString(reader[index++]);					// unique identifier for URL.
-				CheckContent	= Converters.ToBool(reader[index++]);					// true - check content, false - check URL only.
-				AlertOnChange	= Converters.ToBool(reader[index++]);					// true - Alert when changed, false - alert when removed or added
-				IsActive		= Converters.ToBool(reader[index++]);					// Must be activated ?
-				ServerList		= Converters.ToString(reader[index++]);					// Server list
-				UserID			= Converters.ToInt(reader[index++]);
-				Name			= Converters.ToString(reader[index++]);					// Monitor name
-				ContentStartTag = Converters.ToString(reader[index++]);					// Content start tag
-				ContentEndTag	= Converters.ToString(reader[index++]);					// Content end tag
-				Hoster			= Converters.ToString(reader[index++]);					// Hoster of this URL
+					Clear();
+					ID				= id;
+					Modified		= Converters.ToDate(reader[index++]);					// Last modification date
+					Closed			= Converters.ToDate(reader[index++]);					// Close date (when exceed this date, request is removed from Server automatically)
+					Protocol		= (MonitorProtocol)Converters.ToInt(reader[index++]);	// Monitoring protocol
+					URL				= Converters.ToString(reader[index++]);					// URL to monitor.
+					Port			= Converters.ToInt(reader[index++]);						// IP port. 
+					UserName		= Converters.ToString(reader[index++]);					// User name for auth (if needed)
+					Password		= Converters.ToString(reader[index++]);					// User password for auth (if needed)
+					UsePassive		= Converters.ToBool(reader[index++]);					// Passive or active mode (if FTP)
+					HashCode		= Converters.ToString(reader[index++]);					// unique identifier for URL.
+					CheckContent	= Converters.ToBool(reader[index++]);					// true - check content, false - check URL only.
+					AlertOnChange	= Converters.ToBool(reader[index++]);					// true - Alert when changed, false - alert when removed or added
+					IsActive		= Converters.ToBool(reader[index++]);					// Must be activated ?
+					ServerList		= Converters.ToString(reader[index++]);					// Server list
+					UserID			= Converters.ToInt(reader[index++]);
+					Name			= Converters.ToString(reader[index++]);					// Monitor name
+					ContentStartTag = Converters.ToString(reader[index++]);					// Content start tag
+					ContentEndTag	= Converters.ToString(reader[index++]);					// Content end tag
+					Hoster			= Converters.ToString(reader[index++]);					// Hoster of this URL
 
-				retVal = true;
+					retVal = true;
+				}
 			}
-
-			reader.Close();
+			finally
+			{
+				reader.Close();
+			}
 
 			return retVal;
 		}
@@ -312,30 +317,35 @@ namespace ZALTETIX.Common
 
 			SqlDataReader reader = cmd.ExecuteReader();
 			
-			if (reader.Read())
+			try
 			{
-				int index = 0;
+				if (reader.Read())
+				{
+					int index = 0;
 
-				Clear();
-				ID				= id;
-				Modified		= Converters.ToDate(reader[index++]);					// Last modification date
-				Closed			= Converters.ToDate(reader[index++]);					// Close date (when exceed this date, request is removed from Server automatically)
-				Protocol		= (MonitorProtocol)Converters.ToInt(reader[index++]);	// Monitoring protocol
-				URL				= Converters.ToString(reader[index++]);					// URL to monitor.
-				Port			= Converters.ToInt(reader[index++]);						// IP port. 
-				UserName		= Converters.ToString(reader[index++]);					// User name for auth (if needed)
-				Password		= Converters.ToString(reader[index++]);					// User password for auth (if needed)
-				UsePassive		= Converters.ToBool(reader[index++]);					// Passive or active mode (if FTP)
-				HashCode		= Converters.ToString(reader[index++]);					// unique identifier for URL.
-				CheckContent	= Converters.ToBool(reader[index++]);					// true - check content, false - check URL only.
-				AlertOnChange	= Converters.ToBool(reader[index++]);					// true - Alert when changed, false - alert when removed or added
-				IsActive		= Converters.ToBool(reader[index++]);					// Must be activated ?
-				ErrorCount		= Converters.ToInt(reader[index++]);						// Count of errors on last test
+					Clear();
+					ID				= id;
+					Modified		= Converters.ToDate(reader[index++]);					// Last modification date
+					Closed			= Converters.ToDate(reader[index++]);					// Close date (when exceed this date, request is removed from Server automatically)
+					Protocol		= (MonitorProtocol)Converters.ToInt(reader[index++]);	// Monitoring protocol
+					URL				= Converters.ToString(reader[index++]);					// URL to monitor.
+					Port			= Converters.ToInt(reader[index++]);						// IP port. 
+					UserName		= Converters.ToString(reader[index++]);					// User name for auth (if needed)
+					Password		= Converters.ToString(reader[index++]);					// User password for auth (if needed)
+					UsePassive		= Converters.ToBool(reader[index++]);					// Passive or active mode (if FTP)
+					HashCode		= Converters.ToString(reader[index++]);					// unique identifier for URL.
+					CheckContent	= Converters.ToBool(reader[index++]);					// true - check content, false - check URL only.
+					AlertOnChange	= Converters.ToBool(reader[index++]);					// true - Alert when changed, false - alert when removed or added
+					IsActive		= Converters.ToBool(reader[index++]);					// Must be activated ?
+					ErrorCount		= Converters.ToInt(reader[index++]);						// Count of errors on last test
 
-				retVal = true;
+					retVal = true;
+				}
 			}
-
-			reader.Close();
+			finally
+			{
+				reader.Close();
+			}
 
 			return retVal;
 		}

@@ -218,30 +218,33 @@ namespace ZALTETIX.Common {
 			command.CommandText = "SELECT RequestID, StartTime, EndTime, GMT, WeekDays, CheckPeriod, SendAfter, dtNextCheck, TextDown, TextUp, AlertType, Email, SMS, Name, PhoneCallNumber, IsActive FROM MonitorRules WHERE ID = @ID";
 			command.Parameters.Add(new SqlParameter("@ID", (object)id));
 			SqlDataReader reader = command.ExecuteReader();
-			if (reader.Read()) {
-				int index = 0;
-				ID = id;
-				RequestID = Converters.ToInt(reader[index++]);
-				StartTime = Converters.ToDate(reader[index++]).TimeOfDay;
-				EndTime = Converters.ToDate(reader[index++]).TimeOfDay;
-				GMT = Converters.ToInt(reader[index++]);
-				WeekDays = Converters.ToInt(reader[index++]);
-				CheckPeriod = Converters.ToInt(reader[index++]);
-				SendAfter = Converters.ToInt(reader[index++]);
-				dtNextCheck = Converters.ToDate(reader[index++]);
-				TextDown = Converters.ToString(reader[index++]);
-				TextUp = Converters.ToString(reader[index++]);
-				AlertType = Converters.ToInt(reader[index++]);
-				Email = Converters.ToString(reader[index++]);
-				SMS = Converters.ToString(reader[index++]);
-				Name = Converters.ToString(reader[index++]);
-				PhoneCallNumber = Converters.ToString(reader[index++]);
-				IsActive = Converters.ToBool(reader[index++]);
-				loaded = true;
+			try {
+				if (reader.Read()) {
+					int index = 0;
+					ID = id;
+					RequestID = Converters.ToInt(reader[index++]);
+					StartTime = Converters.ToDate(reader[index++]).TimeOfDay;
+					EndTime = Converters.ToDate(reader[index++]).TimeOfDay;
+					GMT = Converters.ToInt(reader[index++]);
+					WeekDays = Converters.ToInt(reader[index++]);
+					CheckPeriod = Converters.ToInt(reader[index++]);
+					SendAfter = Converters.ToInt(reader[index++]);
+					dtNextCheck = Converters.ToDate(reader[index++]);
+					TextDown = Converters.ToString(reader[index++]);
+					TextUp = Converters.ToString(reader[index++]);
+					AlertType = Converters.ToInt(reader[index++]);
+					Email = Converters.ToString(reader[index++]);
+					SMS = Converters.ToString(reader[index++]);
+					Name = Converters.ToString(reader[index++]);
+					PhoneCallNumber = Converters.ToString(reader[index++]);
+					IsActive = Converters.ToBool(reader[index++]);
+					loaded = true;
+				}
+			} finally {
+				// The reader is closed before returning, even after a failed read, as the
+				// connection cannot run another command while it is open.
+				reader.Close();
 			}
-			// The reader is closed before returning, as the connection cannot run another command
-			// while it is open.
-			reader.Close();
 			return loaded;
 		}
 
@@ -307,21 +310,24 @@ namespace ZALTETIX.Common {
 			command.CommandText = "SELECT RequestID, StartTime, EndTime, GMT, WeekDays, CheckPeriod, SendAfter, dtNextCheck, IsActive FROM MonitorRules WHERE ID = @ID";
 			command.Parameters.Add(new SqlParameter("@ID", (object)id));
 			SqlDataReader reader = command.ExecuteReader();
-			if (reader.Read()) {
-				int index = 0;
-				ID = id;
-				RequestID = Converters.ToInt(reader[index++]);
-				StartTime = Converters.ToDate(reader[index++]).TimeOfDay;
-				EndTime = Converters.ToDate(reader[index++]).TimeOfDay;
-				GMT = Converters.ToInt(reader[index++]);
-				WeekDays = Converters.ToInt(reader[index++]);
-				CheckPeriod = Converters.ToInt(reader[index++]);
-				SendAfter = Converters.ToInt(reader[index++]);
-				dtNextCheck = Converters.ToDate(reader[index++]);
-				IsActive = Converters.ToBool(reader[index++]);
-				loaded = true;
+			try {
+				if (reader.Read()) {
+					int index = 0;
+					ID = id;
+					RequestID = Converters.ToInt(reader[index++]);
+					StartTime = Converters.ToDate(reader[index++]).TimeOfDay;
+					EndTime = Converters.ToDate(reader[index++]).TimeOfDay;
+					GMT = Converters.ToInt(reader[index++]);
+					WeekDays = Converters.ToInt(reader[index++]);
+					CheckPeriod = Converters.ToInt(reader[index++]);
+					SendAfter = Converters.ToInt(reader[index++]);
+					dtNextCheck = Converters.ToDate(reader[index++]);
+					IsActive = Converters.ToBool(reader[index++]);
+					loaded = true;
+				}
+			} finally {
+				reader.Close();
 			}
-			reader.Close();
 			return loaded;
 		}
 

@@ -52,16 +52,28 @@ namespace ZALTETIX.Common
         {
             // The queue is paused while filling so workers do not start on a half-loaded batch.
             this.monitorsQueue.Pause();
-            // Locking the queue object serializes with any other code that locks it while adding.
-            lock (this.monitorsQueue)
+            try
             {
-                List<MonitoredItem> items = this.operations.GetMonitoredItems();
-                for (int i = 0; i < items.Count; i++)
+                // Locking the queue object serializes with any other code that locks it while
+                // adding.
+                lock (this.monitorsQueue)
                 {
-                    this.monitorsQueue.Add(items[i]);
+                    List<MonitoredItem> items = this.operations.GetMonitoredItems();
+                    for (int i = 0; i < items.Count; i++)
+                    {
+                        this.monitorsQueue.Add(items[i]);
+                    }
                 }
             }
-            this.monitorsQueue.Resume();
+            catch (Exception ex)
+            {
+                // A failed load is tried again on the next pass.
+                LogFile.Write("LoadMonitors : " + ex.Message);
+            }
+            finally
+            {
+                this.monitorsQueue.Resume();
+            }
         }
     }
 }

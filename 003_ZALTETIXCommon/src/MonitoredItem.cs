@@ -136,7 +136,8 @@ namespace ZALTETIX.Common
 				// A success resets the streak so the next failure run counts from zero.
 				Request.ErrorCount = 0;
 				
-				if (Request.CheckContent)
+				// A restore is reported on its own; the content is compared on the next check.
+				if (Request.CheckContent && Response.StatusCode == StatusCode.OK)
 				{
 					Response.IsChanged = (Response.HashCode != Request.HashCode);
 

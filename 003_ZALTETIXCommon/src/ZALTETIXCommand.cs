@@ -56,7 +56,7 @@ namespace ZALTETIX.Common
 		/// <param name="data">byte array sream received from apiator.</param>
 		public void Parse(byte[] data)
 		{
-			switch (Encoding.ASCII.GetString(data,0,3).ToUpper())
+			switch (data.Length < 3 ? "" : Encoding.ASCII.GetString(data,0,3).ToUpper())
 			{
 				case "INS":
 					Command = ZALTETIXCommandType.INS;

@@ -13,7 +13,7 @@ namespace ZALTETIX.Common
             int StartTime = 0;
             int EndTime = 0;
             MonitorResponse rs = new MonitorResponse();
-            TcpClient client = new TcpClient();
+            TcpClient client = null;
             try
             {
                 StartTime = Environment.TickCount;
@@ -35,7 +35,7 @@ namespace ZALTETIX.Common
             }
             finally
             {
-                if (client.Connected)
+                if (client != null)
                     client.Close();
                 client = null;
             }

@@ -57,6 +57,8 @@ namespace ZALTETIX.Common {
 				response.StatusDescription = ex.Message;
 			} catch (Exception ex) {
 				LogFile.Write(ex.Message);
+				response.StatusCode = StatusCode.ALERT_ERROR;
+				response.StatusDescription = ex.Message;
 			} finally {
 				if (reader != null)
 					reader.Close();

@@ -108,9 +108,15 @@ namespace ZALTETIX.Common
             {
                 rs.StatusCode = StatusCode.ALERT_ERROR;
                 rs.StatusDescription = wex.Message;
+                if (wex.Response != null)
+                {
+                    wex.Response.Close();
+                }
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                rs.StatusCode = StatusCode.ALERT_ERROR;
+                rs.StatusDescription = ex.Message;
             }
             finally
             {

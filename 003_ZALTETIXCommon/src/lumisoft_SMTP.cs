@@ -31,8 +31,6 @@ namespace ZALTETIX.Common
 
                 client.Noop();
 
-                // Disconnect is only reached on success; on an exception the client is dropped
-                // without being disconnected.
                 client.Disconnect();
                 EndTime = Environment.TickCount;
                 rs.ReplyTime = EndTime - StartTime;
@@ -46,6 +44,8 @@ namespace ZALTETIX.Common
             }
             finally
             {
+                if (client.IsConnected)
+                    client.Disconnect();
                 client = null;
             }
             return rs;

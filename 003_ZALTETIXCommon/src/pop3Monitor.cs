@@ -74,8 +74,7 @@ namespace ZALTETIX.Common
                     if (rs.LoadTime == 0) rs.LoadTime = 1;
                 }
 
-                // Sent without CRLF, like the SMTP check.
-                client.Send(Encoding.ASCII.GetBytes("QUIT"));
+                client.Send(Encoding.ASCII.GetBytes("QUIT\r\n"));
                 client.Disconnect();
 
                 rs.StatusCode = StatusCode.OK;

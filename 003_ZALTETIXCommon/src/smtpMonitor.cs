@@ -43,8 +43,7 @@ namespace ZALTETIX.Common
                 EndTime = Environment.TickCount;
                 rs.LoadTime = EndTime - StartTime;
 
-                // QUIT is sent without CRLF.
-                client.Send(Encoding.ASCII.GetBytes("QUIT"));
+                client.Send(Encoding.ASCII.GetBytes("QUIT" + "\r\n"));
                 client.Disconnect();
                 rs.StatusCode = StatusCode.OK;
                 rs.StatusDescription = "+OK";

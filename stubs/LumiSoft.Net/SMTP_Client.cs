@@ -15,5 +15,6 @@ namespace LumiSoft.Net.SMTP.Client
         public void Authenticate(string userName, string password) { client.Authenticate(userName, password); }
         public void Noop() { client.NoOp(); }
         public void Disconnect() { client.Disconnect(true); }
+        public bool IsConnected { get { return client.IsConnected; } }
     }
 }
