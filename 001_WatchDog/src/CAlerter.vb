@@ -12,7 +12,7 @@ Public Class CAlerter
     ByVal smtpServer As String, ByVal smtpPort As Integer, ByVal user As String, ByVal password As String) As String
 
 
-        Dim smtpClient As System.Net.Mail.SmtpClient
+        Dim smtpClient As System.Net.Mail.SmtpClient = Nothing
 
         Dim cResult As String = Nothing
 
@@ -41,6 +41,10 @@ Public Class CAlerter
         Catch oEx As SmtpException
 
             cResult = MLString.ml_string(177, "SmtpException: ") & oEx.Message
+
+        Finally
+
+            If smtpClient IsNot Nothing Then smtpClient.Dispose()
 
         End Try
 

@@ -2,6 +2,7 @@ Partial Public Class formAddSMSKey
 
     Private _key As String
     Private _credits As Integer
+    Private _languageChanged As EventHandler = AddressOf ml_UpdateControls
 
     ''' <summary>
     ''' Setting Key only fills the text box; the getter returns the last checked key, trimmed.
@@ -59,7 +60,11 @@ Partial Public Class formAddSMSKey
         'add code here if needed
         InitializeComponent()
         ml_UpdateControls()
-        AddHandler MlRuntime.MlRuntime.LanguageChanged, AddressOf ml_UpdateControls
+        AddHandler MlRuntime.MlRuntime.LanguageChanged, _languageChanged
+    End Sub
+
+    Private Sub formAddSMSKey_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler MlRuntime.MlRuntime.LanguageChanged, _languageChanged
     End Sub
 
 End Class

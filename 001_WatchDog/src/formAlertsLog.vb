@@ -15,6 +15,7 @@ Public Class formAlertsLog
 
     Private _cnn As Data.Common.DbConnection
     Private _cmd As Data.Common.DbCommand
+    Private _languageChanged As EventHandler = AddressOf ml_UpdateControls
 
 #End Region
 
@@ -71,7 +72,7 @@ Public Class formAlertsLog
 
         ' Form and button text are re-applied whenever the language changes; grid headers are set
         ' only on Load.
-        AddHandler MlRuntime.MlRuntime.LanguageChanged, AddressOf ml_UpdateControls
+        AddHandler MlRuntime.MlRuntime.LanguageChanged, _languageChanged
     End Sub
 
     Public Sub LoadData()
@@ -129,7 +130,7 @@ Public Class formAlertsLog
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, Me.Text)
         Finally
             ' This runs even when the query throws, so the grid is always repainted and the cursor
             ' reset.
@@ -147,6 +148,13 @@ Public Class formAlertsLog
 
     Private Sub formAlertsLog_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Call InitGridHeader()
+    End Sub
+
+    Private Sub formAlertsLog_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler MlRuntime.MlRuntime.LanguageChanged, _languageChanged
+        If _cnn IsNot Nothing Then
+            _cnn.Close()
+        End If
     End Sub
 
     Private Sub formAlertsLog_VisualStyleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisualStyleChanged

@@ -89,7 +89,7 @@ Public Class formAvailability
                 txtEndDate.VisualStyle = [C1].Win.C1Input.VisualStyle.Office2007Silver
                 buttonShow.VisualStyle = [C1].Win.C1Input.VisualStyle.Office2007Silver
                 Me.gridValues.VisualStyle = [C1].Win.C1FlexGrid.VisualStyle.Office2007Silver
-                c = txtStartDate.BackColor
+                c = txtStartDate.ForeColor
         End Select
 
         Me.lblStartDate.ForeColor = c
@@ -142,6 +142,7 @@ Public Class formAvailability
             LoadTextItems()
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, Me.Text)
         Finally
             Me.Cursor = Cursors.Default
         End Try
@@ -407,13 +408,13 @@ Public Class formAvailability
 
                     If TypeOf (_cmd) Is System.Data.OleDb.OleDbCommand Then
                         _cmd.CommandText = "SELECT StatusCode, ReplyTime FROM MonitorResponses" & _
-                             " WHERE RequestID = ? AND dtCreated >= ? AND dtCreated <= ?"
+                             " WHERE RequestID = ? AND dtCreated >= ? AND dtCreated <= ? ORDER BY dtCreated"
                         _cmd.Parameters.Add(New System.Data.OleDb.OleDbParameter("@RequestID", System.Data.OleDb.OleDbType.Integer))
                         _cmd.Parameters.Add(New System.Data.OleDb.OleDbParameter("@StartDate", System.Data.OleDb.OleDbType.Date))
                         _cmd.Parameters.Add(New System.Data.OleDb.OleDbParameter("@EndDate", System.Data.OleDb.OleDbType.Date))
                     ElseIf TypeOf (_cmd) Is System.Data.SqlClient.SqlCommand Then
                         _cmd.CommandText = "SELECT StatusCode, ReplyTime FROM MonitorResponses" & _
-                             " WHERE RequestID = ? AND dtCreated >= ? AND dtCreated <= ?"
+                             " WHERE RequestID = ? AND dtCreated >= ? AND dtCreated <= ? ORDER BY dtCreated"
                         _cmd.Parameters.Add(New System.Data.SqlClient.SqlParameter("@RequestID", SqlDbType.Int))
                         _cmd.Parameters.Add(New System.Data.OleDb.OleDbParameter("@StartDate", SqlDbType.DateTime))
                         _cmd.Parameters.Add(New System.Data.OleDb.OleDbParameter("@EndDate", SqlDbType.DateTime))
@@ -545,7 +546,9 @@ Public Class formAvailability
                 ' for each row.
                 serieDateValues(i) = DateTime.FromOADate(CType(serie1.XValues(i), Double))
             Next
-        Catch
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, Me.Text)
+            Exit Sub
         Finally
             Me.Cursor = Cursors.Default
         End Try

@@ -364,7 +364,7 @@ Public Class formEmailSettings
     End Sub
 
     Private Sub SendTestMessage()
-        Dim client As Net.Mail.SmtpClient
+        Dim client As Net.Mail.SmtpClient = Nothing
         Dim frmGetAddress As New frmTestAddress()
 
         ' Nothing is sent unless the address dialog closes with OK.
@@ -394,8 +394,10 @@ Public Class formEmailSettings
             Finally
                 ' The cursor is restored in Finally so it resets after both success and failure.
                 Me.Cursor = Cursors.Default
+                If client IsNot Nothing Then client.Dispose()
             End Try
         End If
+        frmGetAddress.Dispose()
     End Sub
 
 #End Region

@@ -192,7 +192,7 @@ Public Class formPages
             End If
 
         Catch ex As Exception
-
+            MsgBox(ml_string(219, "Sorry, the content is not viewable."), MsgBoxStyle.Information, My.Application.Info.ProductName)
         Finally
             If _rd IsNot Nothing Then
                 _rd.Close()

@@ -133,8 +133,9 @@ Public Class formSMSSettings
 
         If dialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
             AddKey(New SMSKey(dialog.Key, dialog.Credits))
-            dialog = Nothing
         End If
+        dialog.Dispose()
+        dialog = Nothing
     End Sub
 
     Private Sub buttonOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonOk.Click

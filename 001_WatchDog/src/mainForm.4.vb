@@ -221,10 +221,13 @@ Partial Public Class mainForm
                     cmd.CommandType = CommandType.Text
                     cmd.CommandText = "DELETE FROM MonitorResponses WHERE RequestID = " & requestID
                     cmd.Connection.Open()
-                    cmd.ExecuteNonQuery()
-                    cmd.CommandText = "DELETE FROM Pages WHERE RequestID = " & requestID
-                    cmd.ExecuteNonQuery()
-                    cmd.Connection.Close()
+                    Try
+                        cmd.ExecuteNonQuery()
+                        cmd.CommandText = "DELETE FROM Pages WHERE RequestID = " & requestID
+                        cmd.ExecuteNonQuery()
+                    Finally
+                        cmd.Connection.Close()
+                    End Try
                     cmd = Nothing
 
                 Catch ex As Exception

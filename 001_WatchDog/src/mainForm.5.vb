@@ -432,25 +432,28 @@ Partial Public Class mainForm
         End If
 
         Command.Connection.Open()
-        Command.Parameters("@RequestID").Value = ID
-        Reader = Command.ExecuteReader()
+        Try
+            Command.Parameters("@RequestID").Value = ID
+            Reader = Command.ExecuteReader()
 
-        ' With no responses for the ID, both counts stay 0 and the pie is drawn empty with the
-        ' bare "Availability" label.
-        If Reader.HasRows Then
-            ' show all responses from log for specified response
-            While Reader.Read()
-                Select Case CType(Reader.GetValue(0), StatusCode)
-                    ' The four failure codes count as unavailable. Every other status, including
-                    ' SEND_ALERT_CHANGE and SERVICE_RESTORED, counts as available.
-                    Case StatusCode.ALERT_ERROR, StatusCode.ERROR, StatusCode.SEND_ALERT_ERROR, StatusCode.SEND_ERROR
-                        statusError += Reader.GetValue(1)
-                    Case Else
-                        statusOk += Reader.GetValue(1)
-                End Select
-            End While
-        End If
-        Command.Connection.Close()
+            ' With no responses for the ID, both counts stay 0 and the pie is drawn empty with the
+            ' bare "Availability" label.
+            If Reader.HasRows Then
+                ' show all responses from log for specified response
+                While Reader.Read()
+                    Select Case CType(Reader.GetValue(0), StatusCode)
+                        ' The four failure codes count as unavailable. Every other status, including
+                        ' SEND_ALERT_CHANGE and SERVICE_RESTORED, counts as available.
+                        Case StatusCode.ALERT_ERROR, StatusCode.ERROR, StatusCode.SEND_ALERT_ERROR, StatusCode.SEND_ERROR
+                            statusError += Reader.GetValue(1)
+                        Case Else
+                            statusOk += Reader.GetValue(1)
+                    End Select
+                End While
+            End If
+        Finally
+            Command.Connection.Close()
+        End Try
 
         Command = Nothing
         ' Rendering happens after the connection is closed, so the chart redraw never holds it
@@ -559,32 +562,35 @@ Partial Public Class mainForm
         End If
 
         Command.Connection.Open()
-        Command.Parameters("@RequestID").Value = RequestID
-        Reader = Command.ExecuteReader()
-        m_loadTime.Values.Clear()
-        m_replyTime.Values.Clear()
-        ' The axis labels are cleared together with both series so label positions keep matching
-        ' bar positions.
-        m_chartTime.Axis(Xceed.Chart.Core.StandardAxis.PrimaryX).Labels.Clear()
-        If Reader.HasRows Then
-            While Reader.Read()
-                ' Rows arrive newest first (ORDER BY dtCreated DESC, TOP 40). Inserting each at
-                ' index 0 reverses them, so the oldest of the 40 is drawn on the left and the
-                ' newest on the right.
-                m_loadTime.Values.Insert(0, Reader.GetValue(0))
-                m_replyTime.Values.Insert(0, Reader.GetValue(1))
-                ' Only every fifth bar gets a time label, counted from the newest. With 40 rows,
-                ' indexes 0, 5, …, 35 give 8 labels. An empty label is still inserted so labels
-                ' stay aligned with bars.
-                If index Mod 5 = 0 Then
-                    m_chartTime.Axis(Xceed.Chart.Core.StandardAxis.PrimaryX).Labels.Insert(0, CDate(Reader.GetValue(2)).ToString("HH:mm"))
-                Else
-                    m_chartTime.Axis(Xceed.Chart.Core.StandardAxis.PrimaryX).Labels.Insert(0, "")
-                End If
-                index += 1
-            End While
-        End If
-        Command.Connection.Close()
+        Try
+            Command.Parameters("@RequestID").Value = RequestID
+            Reader = Command.ExecuteReader()
+            m_loadTime.Values.Clear()
+            m_replyTime.Values.Clear()
+            ' The axis labels are cleared together with both series so label positions keep matching
+            ' bar positions.
+            m_chartTime.Axis(Xceed.Chart.Core.StandardAxis.PrimaryX).Labels.Clear()
+            If Reader.HasRows Then
+                While Reader.Read()
+                    ' Rows arrive newest first (ORDER BY dtCreated DESC, TOP 40). Inserting each at
+                    ' index 0 reverses them, so the oldest of the 40 is drawn on the left and the
+                    ' newest on the right.
+                    m_loadTime.Values.Insert(0, Reader.GetValue(0))
+                    m_replyTime.Values.Insert(0, Reader.GetValue(1))
+                    ' Only every fifth bar gets a time label, counted from the newest. With 40 rows,
+                    ' indexes 0, 5, …, 35 give 8 labels. An empty label is still inserted so labels
+                    ' stay aligned with bars.
+                    If index Mod 5 = 0 Then
+                        m_chartTime.Axis(Xceed.Chart.Core.StandardAxis.PrimaryX).Labels.Insert(0, CDate(Reader.GetValue(2)).ToString("HH:mm"))
+                    Else
+                        m_chartTime.Axis(Xceed.Chart.Core.StandardAxis.PrimaryX).Labels.Insert(0, "")
+                    End If
+                    index += 1
+                End While
+            End If
+        Finally
+            Command.Connection.Close()
+        End Try
         Command = Nothing
         chartReplyTime.Refresh()
     End Sub

@@ -119,6 +119,7 @@ Partial Public Class mainForm
             My.Settings.EmailServerDown = frmEmail.MessageServerDown
             My.Settings.EmailServerUp = frmEmail.MessageServerUp
         End If
+        frmEmail.Dispose()
         frmEmail = Nothing
 
     End Sub
@@ -462,9 +463,9 @@ Partial Public Class mainForm
 #End Region
 
     Private Sub mainForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        ' Every close path goes through this prompt, including the Exit button and the tray menu.
-        ' Answering No cancels the close.
-        If MsgBox(MLString.ml_string(247, "Do you really want to exit WatchDog?"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo, My.Application.Info.ProductName) = MsgBoxResult.Yes Then
+        ' Every close path goes through this prompt, including the Exit button and the tray menu,
+        ' except a Windows shutdown or logoff. Answering No cancels the close.
+        If e.CloseReason = CloseReason.WindowsShutDown OrElse MsgBox(MLString.ml_string(247, "Do you really want to exit WatchDog?"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo, My.Application.Info.ProductName) = MsgBoxResult.Yes Then
             e.Cancel = False
         Else
             e.Cancel = True
