@@ -1,6 +1,7 @@
 Imports System
 
 Partial Public Class formAbout
+	Private _languageChanged As EventHandler = AddressOf ml_UpdateControls
 
 	Private Sub formAbout_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 		' The constructor has already put the translated template in the label, so every
@@ -23,10 +24,10 @@ Partial Public Class formAbout
 		'add code here if needed
 		InitializeComponent()
 		ml_UpdateControls()
-		AddHandler MlRuntime.MlRuntime.LanguageChanged, AddressOf ml_UpdateControls
+		AddHandler MlRuntime.MlRuntime.LanguageChanged, _languageChanged
 	End Sub
 
 	Private Sub formAbout_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-		RemoveHandler MlRuntime.MlRuntime.LanguageChanged, AddressOf ml_UpdateControls
+		RemoveHandler MlRuntime.MlRuntime.LanguageChanged, _languageChanged
 	End Sub
 End Class

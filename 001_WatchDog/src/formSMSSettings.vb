@@ -79,6 +79,7 @@ Public Class formSMSSettings
 
     End Sub
     Dim _navagation As formBrowser
+    Private _languageChanged As EventHandler = AddressOf Me.ml_UpdateControls
     Public Sub Detach() Implements ZALTETIX.Application.KeyStoreCallBack.Detach
         _navagation = Nothing
     End Sub
@@ -91,7 +92,7 @@ Public Class formSMSSettings
             _navagation.Close()
             _navagation = Nothing
         End If
-        RemoveHandler MlRuntime.MlRuntime.LanguageChanged, AddressOf Me.ml_UpdateControls
+        RemoveHandler MlRuntime.MlRuntime.LanguageChanged, _languageChanged
     End Sub
 
     Private Sub formSMSSettings_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
@@ -134,8 +135,9 @@ Public Class formSMSSettings
 
         If dialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
             AddKey(New SMSKey(dialog.Key, dialog.Credits))
-            dialog = Nothing
         End If
+        dialog.Dispose()
+        dialog = Nothing
     End Sub
 
     Private Sub buttonOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonOk.Click
@@ -180,6 +182,6 @@ Public Class formSMSSettings
         ' Add any initialization after the InitializeComponent() call.
         ml_UpdateControls()
         ' Re-applies the translated texts whenever the language changes.
-        AddHandler MlRuntime.MlRuntime.LanguageChanged, AddressOf Me.ml_UpdateControls
+        AddHandler MlRuntime.MlRuntime.LanguageChanged, _languageChanged
     End Sub
 End Class
