@@ -148,7 +148,7 @@ namespace BRAREREL.Tools
         }
 
         /// <summary>
-        /// Метод копирует одну последовательность байт во внутользованную
+        /// Метод копирует одну последовательность байт в другую
         /// </summary>
         /// <param name="src">Источник</param>
         /// <param name="dst">Назначение</param>
@@ -164,7 +164,7 @@ namespace BRAREREL.Tools
         }
 
         /// <summary>
-        /// Метод копирует одну последовательность байт во внутользованную
+        /// Метод копирует одну последовательность байт в другую
         /// </summary>
         /// <param name="src">Источник</param>
         /// <param name="dst">Назначение</param>
@@ -184,9 +184,9 @@ namespace BRAREREL.Tools
         #region Conversions
 
         /// <summary>
-        /// Метод опвеляющий является ли заданный объект числом
+        /// Метод определяющий является ли заданный объект числом
         /// </summary>
-        /// <param name="Value">Објект</param>
+        /// <param name="Value">Объект</param>
         /// <returns>true - если является, false - не является</returns>
         public static bool IsNumeric(object Value)
         {
@@ -204,7 +204,7 @@ namespace BRAREREL.Tools
         }
 
         /// <summary>
-        /// Метод опвеляющий является ли заданный объект числом целого типа
+        /// Метод определяющий является ли заданный объект числом целого типа
         /// </summary>
         /// <param name="Value">Объект</param>
         /// <returns>true - если является, false - не является</returns>
@@ -424,7 +424,7 @@ namespace BRAREREL.Tools
         }
 
         /// <summary>
-        /// Метод реализующий конвертирования объекта перименоватьельного типа в System.TimeSpan
+        /// Метод реализующий конвертирования объекта произвольного типа в System.TimeSpan
         /// </summary>
         /// <param name="value">Объект</param>
         /// <param name="defValue">Значение по умолчанию</param>
@@ -440,7 +440,7 @@ namespace BRAREREL.Tools
         }
 
         /// <summary>
-        /// Метод реализующий конвертирования объекта перименоватьельного типа в System.TimeSpan
+        /// Метод реализующий конвертирования объекта произвольного типа в System.TimeSpan
         /// </summary>
         /// <param name="value">Объект</param>
         /// <returns>Время</returns>
@@ -519,7 +519,7 @@ namespace BRAREREL.Tools
             // Non-empty text is parsed with DateTime.MinValue as the fallback. Empty text gives
             // DBNull or DateTime.MinValue.
             if (!IsEmptyString(Value)) return ToDate(Value);
-            return EmptyIsDBNull ? (object)System.DBNull.Value : (object)ToDate("");
+            return EmptyIsDBNull ? DBNull.Value : (object)ToDate("");
         }
 
         /// <summary>
@@ -605,8 +605,7 @@ namespace BRAREREL.Tools
 		{
 			// Goes from UTF-16 to UTF-8 in two steps and gives the same bytes as
 			// Encoding.UTF8.GetBytes(str).
-			byte[] UTF8_bytes = Encoding.Convert(Encoding.Unicode, Encoding.UTF8, Encoding.Unicode.GetBytes(str));
-			return UTF8_bytes;
+			return Encoding.Convert(Encoding.Unicode, Encoding.UTF8, Encoding.Unicode.GetBytes(str));
 		}
  
         /// <summary>

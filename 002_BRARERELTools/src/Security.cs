@@ -6,7 +6,7 @@ using BlowfishNET.JavaInterop;
 namespace BRAREREL.Tools
 {
     /// <summary>
-    ///  Класе реализующий функции безопасности
+    ///  Класс реализующий функции безопасности
     /// </summary>
     public sealed class Security
     {
@@ -23,7 +23,7 @@ namespace BRAREREL.Tools
         {
             // The text is encoded as UTF-16 (Encoding.Unicode), so decrypted output must be
             // decoded the same way to give back the string.
-            return BlowFishEncode( System.Text.Encoding.Unicode.GetBytes(data), key);
+            return BlowFishEncode( Encoding.Unicode.GetBytes(data), key);
         }
 
         /// <summary>
