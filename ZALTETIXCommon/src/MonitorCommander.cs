@@ -51,7 +51,7 @@ namespace ZALTETIX.Common
 
                 // Only a reply starting with "+" counts as accepted; an empty reply throws in
                 // Substring and is caught below as false.
-                return (response.Substring(0, 1) == "+") ? true : false;
+                return response.Substring(0, 1) == "+";
             }
             catch
             {

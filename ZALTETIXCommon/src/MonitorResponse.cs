@@ -58,7 +58,7 @@ namespace ZALTETIX.Common {
 			values[2] = RuleID;
 			// Created is sent converted to UTC and then shifted by GMT hours. Example: 12:00 UTC
 			// with GMT 3 is sent as 15:00.
-			values[3] = Converters.ToDateStringIndependet(TimeZone.CurrentTimeZone.ToUniversalTime(Created).AddHours((double)GMT));
+			values[3] = Converters.ToDateStringIndependet(TimeZone.CurrentTimeZone.ToUniversalTime(Created).AddHours(GMT));
 			values[4] = ReplyTime;
 			values[5] = LoadTime;
 			values[6] = ContentSize;
@@ -76,25 +76,25 @@ namespace ZALTETIX.Common {
 		/// Reads the response from a tab separated line.
 		/// </summary>
 		public bool Parse(string data) {
-			string[] parts = data.Split(new char[] { '\t' });
+			string[] parts = data.Split('\t');
 			Clear();
 			if (parts.Length != ELEMENT_COUNT)
 				return false;
 			try {
 				int index = 0;
-				MonitorID = Converters.ToInt((object)parts[index++]);
-				RequestID = Converters.ToInt((object)parts[index++]);
-				RuleID = Converters.ToInt((object)parts[index++]);
+				MonitorID = Converters.ToInt(parts[index++]);
+				RequestID = Converters.ToInt(parts[index++]);
+				RuleID = Converters.ToInt(parts[index++]);
 				// The time is read back as sent, still shifted by GMT, without converting to local
 				// time.
 				Created = Converters.ToDateIndependet(parts[index++]);
-				ReplyTime = Converters.ToInt((object)parts[index++]);
-				LoadTime = Converters.ToInt((object)parts[index++]);
-				ContentSize = Converters.ToInt((object)parts[index++]);
+				ReplyTime = Converters.ToInt(parts[index++]);
+				LoadTime = Converters.ToInt(parts[index++]);
+				ContentSize = Converters.ToInt(parts[index++]);
 				HashCode = parts[index++];
-				IsChanged = Converters.ToInt((object)parts[index++]) != 0;
+				IsChanged = Converters.ToInt(parts[index++]) != 0;
 				// Any integer is cast to StatusCode, including values with no named member.
-				StatusCode = (StatusCode)Converters.ToInt((object)parts[index++]);
+				StatusCode = (StatusCode)Converters.ToInt(parts[index++]);
 				StatusDescription = parts[index++];
 				AlertError = parts[index++];
 			} catch {

@@ -94,22 +94,22 @@ namespace ZALTETIX.Common {
 		public bool Parse(string data) {
 			// Clear runs before the count check, so a rejected line still leaves the rule reset to
 			// defaults.
-			string[] parts = data.Split(new char[] { '\t' });
+			string[] parts = data.Split('\t');
 			Clear();
 			if (parts.Length != ELEMENT_COUNT)
 				return false;
 			try {
 				int index = 0;
-				ID = Converters.ToInt((object)parts[index++]);
-				RequestID = Converters.ToInt((object)parts[index++]);
+				ID = Converters.ToInt(parts[index++]);
+				RequestID = Converters.ToInt(parts[index++]);
 				StartTime = Converters.ToDateIndependet(parts[index++]).TimeOfDay;
 				EndTime = Converters.ToDateIndependet(parts[index++]).TimeOfDay;
-				GMT = Converters.ToInt((object)parts[index++]);
-				WeekDays = Converters.ToInt((object)parts[index++]);
-				CheckPeriod = Converters.ToInt((object)parts[index++]);
-				SendAfter = Converters.ToInt((object)parts[index++]);
+				GMT = Converters.ToInt(parts[index++]);
+				WeekDays = Converters.ToInt(parts[index++]);
+				CheckPeriod = Converters.ToInt(parts[index++]);
+				SendAfter = Converters.ToInt(parts[index++]);
 				// Any positive number counts as active; zero or a negative value is inactive.
-				IsActive = Converters.ToInt((object)parts[index++]) > 0;
+				IsActive = Converters.ToInt(parts[index++]) > 0;
 			} catch {
 				return false;
 			}
@@ -166,12 +166,12 @@ namespace ZALTETIX.Common {
 			if (isActive(dt)) {
 				DateTime start = new DateTime(dt.Year, dt.Month, dt.Day).Add(StartTime);
 				// The result is not capped at EndTime; a time past it is left as returned.
-				return start.AddMinutes((double)(((long)((dt.TimeOfDay - StartTime).TotalMinutes / CheckPeriod) + 1L) * CheckPeriod));
+				return start.AddMinutes(((long)((dt.TimeOfDay - StartTime).TotalMinutes / CheckPeriod) + 1L) * CheckPeriod);
 			}
-			return getNeariestStartTime(dt);
+			return getNearestStartTime(dt);
 		}
 
-		private DateTime getNeariestStartTime(DateTime dt) {
+		private DateTime getNearestStartTime(DateTime dt) {
 			int days = 0;
 			// An active day whose StartTime is still ahead keeps today's date; otherwise the
 			// search moves forward one day at a time.
@@ -191,7 +191,7 @@ namespace ZALTETIX.Common {
 
 		public bool ExistInDB(int id, SqlConnection connection) {
 			SqlCommand command = new SqlCommand("SELECT ID FROM MonitorRules WHERE ID = @ID", connection);
-			command.Parameters.Add(new SqlParameter("@ID", (object)id));
+			command.Parameters.Add(new SqlParameter("@ID", id));
 			// ExecuteScalar gives null when no row matches, so this is true only for an existing
 			// ID.
 			return command.ExecuteScalar() != null;
@@ -199,7 +199,7 @@ namespace ZALTETIX.Common {
 
 		public bool DeleteFromDB(int id, SqlConnection connection) {
 			SqlCommand command = new SqlCommand("DELETE FROM MonitorRules WHERE ID = @ID", connection);
-			command.Parameters.Add(new SqlParameter("@ID", (object)id));
+			command.Parameters.Add(new SqlParameter("@ID", id));
 			if (command.ExecuteNonQuery() > 0) {
 				// The in-memory rule is reset only when a row was actually removed.
 				Clear();
@@ -216,7 +216,7 @@ namespace ZALTETIX.Common {
 			// Column order here must match the order of the reads below, since fields are read by
 			// position.
 			command.CommandText = "SELECT RequestID, StartTime, EndTime, GMT, WeekDays, CheckPeriod, SendAfter, dtNextCheck, TextDown, TextUp, AlertType, Email, SMS, Name, PhoneCallNumber, IsActive FROM MonitorRules WHERE ID = @ID";
-			command.Parameters.Add(new SqlParameter("@ID", (object)id));
+			command.Parameters.Add(new SqlParameter("@ID", id));
 			SqlDataReader reader = command.ExecuteReader();
 			try {
 				if (reader.Read()) {
@@ -268,27 +268,27 @@ namespace ZALTETIX.Common {
 			command.CommandType = CommandType.Text;
 			command.CommandText = "UPDATE MonitorRules SET RequestID=@RequestID, StartTime=@StartTime, EndTime=@EndTime, GMT=@GMT, WeekDays=@WeekDays, CheckPeriod=@CheckPeriod, SendAfter=@SendAfter, dtNextCheck=@dtNextCheck, TextDown=@TextDown, TextUp=@TextUp, AlertType=@AlertType, Email=@Email, SMS=@SMS, Name=@Name, PhoneCallNumber=@PhoneCallNumber, IsActive=@IsActive WHERE ID=@ID";
 			AddServerParameters(command);
-			command.Parameters.Add(new SqlParameter("@ID", (object)ID));
+			command.Parameters.Add(new SqlParameter("@ID", ID));
 			return command.ExecuteNonQuery() > 0;
 		}
 
 		private void AddServerParameters(SqlCommand command) {
-			command.Parameters.Add(new SqlParameter("@RequestID", (object)RequestID));
-			command.Parameters.Add(new SqlParameter("@StartTime", (object)DateTime.Now.Date.Add(StartTime)));
-			command.Parameters.Add(new SqlParameter("@EndTime", (object)DateTime.Now.Date.Add(EndTime)));
-			command.Parameters.Add(new SqlParameter("@GMT", (object)GMT));
-			command.Parameters.Add(new SqlParameter("@WeekDays", (object)WeekDays));
-			command.Parameters.Add(new SqlParameter("@CheckPeriod", (object)CheckPeriod));
-			command.Parameters.Add(new SqlParameter("@SendAfter", (object)SendAfter));
-			command.Parameters.Add(new SqlParameter("@dtNextCheck", (object)dtNextCheck));
-			command.Parameters.Add(new SqlParameter("@TextDown", (object)TextDown));
-			command.Parameters.Add(new SqlParameter("@TextUp", (object)TextUp));
-			command.Parameters.Add(new SqlParameter("@AlertType", (object)AlertType));
-			command.Parameters.Add(new SqlParameter("@Email", (object)Email));
-			command.Parameters.Add(new SqlParameter("@SMS", (object)SMS));
-			command.Parameters.Add(new SqlParameter("@Name", (object)Name));
-			command.Parameters.Add(new SqlParameter("@PhoneCallNumber", (object)PhoneCallNumber));
-			command.Parameters.Add(new SqlParameter("@IsActive", (object)(IsActive ? 1 : 0)));
+			command.Parameters.Add(new SqlParameter("@RequestID", RequestID));
+			command.Parameters.Add(new SqlParameter("@StartTime", DateTime.Now.Date.Add(StartTime)));
+			command.Parameters.Add(new SqlParameter("@EndTime", DateTime.Now.Date.Add(EndTime)));
+			command.Parameters.Add(new SqlParameter("@GMT", GMT));
+			command.Parameters.Add(new SqlParameter("@WeekDays", WeekDays));
+			command.Parameters.Add(new SqlParameter("@CheckPeriod", CheckPeriod));
+			command.Parameters.Add(new SqlParameter("@SendAfter", SendAfter));
+			command.Parameters.Add(new SqlParameter("@dtNextCheck", dtNextCheck));
+			command.Parameters.Add(new SqlParameter("@TextDown", TextDown));
+			command.Parameters.Add(new SqlParameter("@TextUp", TextUp));
+			command.Parameters.Add(new SqlParameter("@AlertType", AlertType));
+			command.Parameters.Add(new SqlParameter("@Email", Email));
+			command.Parameters.Add(new SqlParameter("@SMS", SMS));
+			command.Parameters.Add(new SqlParameter("@Name", Name));
+			command.Parameters.Add(new SqlParameter("@PhoneCallNumber", PhoneCallNumber));
+			command.Parameters.Add(new SqlParameter("@IsActive", IsActive ? 1 : 0));
 		}
 
 		/// <summary>
@@ -308,7 +308,7 @@ namespace ZALTETIX.Common {
 			command.CommandType = CommandType.Text;
 			// This reads only the schedule columns; texts and contacts are left as they were.
 			command.CommandText = "SELECT RequestID, StartTime, EndTime, GMT, WeekDays, CheckPeriod, SendAfter, dtNextCheck, IsActive FROM MonitorRules WHERE ID = @ID";
-			command.Parameters.Add(new SqlParameter("@ID", (object)id));
+			command.Parameters.Add(new SqlParameter("@ID", id));
 			SqlDataReader reader = command.ExecuteReader();
 			try {
 				if (reader.Read()) {
@@ -339,16 +339,16 @@ namespace ZALTETIX.Common {
 				// Here the ID is inserted explicitly rather than generated, so the caller's ID is
 				// kept.
 				command.CommandText = "INSERT INTO MonitorRules(ID,RequestID, StartTime, EndTime, GMT, WeekDays, CheckPeriod, SendAfter, dtNextCheck, IsActive) VALUES(@ID,@RequestID, @StartTime, @EndTime, @GMT, @WeekDays, @CheckPeriod, @SendAfter, @dtNextCheck, @IsActive);SELECT @@IDENTITY";
-				command.Parameters.Add(new SqlParameter("@ID", (object)ID));
-				command.Parameters.Add(new SqlParameter("@RequestID", (object)RequestID));
-				command.Parameters.Add(new SqlParameter("@StartTime", (object)DateTime.Now.Date.Add(StartTime)));
-				command.Parameters.Add(new SqlParameter("@EndTime", (object)DateTime.Now.Date.Add(EndTime)));
-				command.Parameters.Add(new SqlParameter("@WeekDays", (object)WeekDays));
-				command.Parameters.Add(new SqlParameter("@GMT", (object)GMT));
-				command.Parameters.Add(new SqlParameter("@CheckPeriod", (object)CheckPeriod));
-				command.Parameters.Add(new SqlParameter("@SendAfter", (object)SendAfter));
-				command.Parameters.Add(new SqlParameter("@dtNextCheck", (object)dtNextCheck));
-				command.Parameters.Add(new SqlParameter("@IsActive", (object)(IsActive ? 1 : 0)));
+				command.Parameters.Add(new SqlParameter("@ID", ID));
+				command.Parameters.Add(new SqlParameter("@RequestID", RequestID));
+				command.Parameters.Add(new SqlParameter("@StartTime", DateTime.Now.Date.Add(StartTime)));
+				command.Parameters.Add(new SqlParameter("@EndTime", DateTime.Now.Date.Add(EndTime)));
+				command.Parameters.Add(new SqlParameter("@WeekDays", WeekDays));
+				command.Parameters.Add(new SqlParameter("@GMT", GMT));
+				command.Parameters.Add(new SqlParameter("@CheckPeriod", CheckPeriod));
+				command.Parameters.Add(new SqlParameter("@SendAfter", SendAfter));
+				command.Parameters.Add(new SqlParameter("@dtNextCheck", dtNextCheck));
+				command.Parameters.Add(new SqlParameter("@IsActive", IsActive ? 1 : 0));
 				// Success is reported once the statement runs without error, whether or not a row
 				// count came back.
 				command.ExecuteNonQuery();
@@ -368,16 +368,16 @@ namespace ZALTETIX.Common {
 				command.Connection = connection;
 				command.CommandType = CommandType.Text;
 				command.CommandText = "UPDATE MonitorRules SET RequestID=@RequestID, StartTime=@StartTime, EndTime=@EndTime, GMT=@GMT, WeekDays=@WeekDays, CheckPeriod=@CheckPeriod, SendAfter=@SendAfter, dtNextCheck=@dtNextCheck, IsActive=@IsActive WHERE ID=@ID";
-				command.Parameters.Add(new SqlParameter("@RequestID", (object)RequestID));
-				command.Parameters.Add(new SqlParameter("@StartTime", (object)DateTime.Now.Date.Add(StartTime)));
-				command.Parameters.Add(new SqlParameter("@EndTime", (object)DateTime.Now.Date.Add(EndTime)));
-				command.Parameters.Add(new SqlParameter("@GMT", (object)GMT));
-				command.Parameters.Add(new SqlParameter("@WeekDays", (object)WeekDays));
-				command.Parameters.Add(new SqlParameter("@CheckPeriod", (object)CheckPeriod));
-				command.Parameters.Add(new SqlParameter("@SendAfter", (object)SendAfter));
-				command.Parameters.Add(new SqlParameter("@dtNextCheck", (object)dtNextCheck));
-				command.Parameters.Add(new SqlParameter("@IsActive", (object)(IsActive ? 1 : 0)));
-				command.Parameters.Add(new SqlParameter("@ID", (object)ID));
+				command.Parameters.Add(new SqlParameter("@RequestID", RequestID));
+				command.Parameters.Add(new SqlParameter("@StartTime", DateTime.Now.Date.Add(StartTime)));
+				command.Parameters.Add(new SqlParameter("@EndTime", DateTime.Now.Date.Add(EndTime)));
+				command.Parameters.Add(new SqlParameter("@GMT", GMT));
+				command.Parameters.Add(new SqlParameter("@WeekDays", WeekDays));
+				command.Parameters.Add(new SqlParameter("@CheckPeriod", CheckPeriod));
+				command.Parameters.Add(new SqlParameter("@SendAfter", SendAfter));
+				command.Parameters.Add(new SqlParameter("@dtNextCheck", dtNextCheck));
+				command.Parameters.Add(new SqlParameter("@IsActive", IsActive ? 1 : 0));
+				command.Parameters.Add(new SqlParameter("@ID", ID));
 				command.ExecuteNonQuery();
 				return true;
 			} catch (Exception ex) {

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Threading;
 using BlackHen.Threading;
-using ZALTETIX.Common;
 
 namespace ZALTETIX.Common
 {
@@ -12,7 +11,7 @@ namespace ZALTETIX.Common
         WorkQueue monitorsQueue = null;
         int loadMonitorsDelay = 0;
         OperationSet operations;
-        public MonitorServer(OperationSet Operation, int LoadMonitorsDelay, int ThreadsCount, int ConcurentsCount)
+        public MonitorServer(OperationSet Operation, int LoadMonitorsDelay, int ThreadsCount, int ConcurrentCount)
         {
             this.operations = Operation;
             this.loadMonitorsDelay = LoadMonitorsDelay;
@@ -20,7 +19,7 @@ namespace ZALTETIX.Common
             this.monitorsQueue = new WorkQueue();
             // ConcurrentLimit caps work items running at once; MaxThreads caps the pool threads
             // serving them.
-            this.monitorsQueue.ConcurrentLimit = ConcurentsCount;
+            this.monitorsQueue.ConcurrentLimit = ConcurrentCount;
             ((WorkThreadPool)this.monitorsQueue.WorkerPool).MaxThreads = ThreadsCount;
         }
         public WorkQueue Queue

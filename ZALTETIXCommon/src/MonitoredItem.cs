@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using BlackHen.Threading;
-using ZALTETIX.Common;
 
 namespace ZALTETIX.Common
 {
@@ -24,7 +23,7 @@ namespace ZALTETIX.Common
 	/// Member names are stored as they stand, including LENGHT.
 	/// </summary>
 	public enum MonitorProtocol { HTTP, HTTPS, FTP, POP3, SMTP, CUSTOM, PING, DNS, LENGHT }
-	// Add here all of the possible notication methods - OR included as many will be selected.
+	// Add here all of the possible notification methods - OR included as many will be selected.
 	// Allow for only 31 notification methods.
 	[Flags]
 	public enum NotificationType { EMAIL = 1, SMS = 2, PHONE_CALL = 4, POPUP_WINDOW = 8,

@@ -60,9 +60,8 @@ namespace ZALTETIX.Common
                 }
                 m_Connected = false;
             }
-            catch (Exception ex)
+            catch (Exception)
             {
-                string result = ex.Message;
             }
         }
 
@@ -73,16 +72,16 @@ namespace ZALTETIX.Common
 
         public byte[] Receive()
         {
-            int dataavaliable = 0;
+            int bytesRead = 0;
             byte[] buffer = new byte[BUFFER_SIZE];
             MemoryStream myMemoryStream = new MemoryStream();
             do
             {
                 // Blocks until at least one byte or close; a closed connection returns 0 and an
                 // empty array.
-                dataavaliable = networkStream.Read(buffer, 0, BUFFER_SIZE);
-                if (dataavaliable > 0)
-                    myMemoryStream.Write(buffer, 0, dataavaliable);
+                bytesRead = networkStream.Read(buffer, 0, BUFFER_SIZE);
+                if (bytesRead > 0)
+                    myMemoryStream.Write(buffer, 0, bytesRead);
             }
             while (networkStream.DataAvailable);
 
