@@ -7,14 +7,14 @@ using BRAREREL.Tools;
 
 namespace ZALTETIX.Common
 {
-    public class TrustAllCertificatePolicy : ICertificatePolicy
+    public class ValidCertificatePolicy : ICertificatePolicy
     {
-        public TrustAllCertificatePolicy()
+        public ValidCertificatePolicy()
         {}
 	    
         /// <summary>
-        /// Despite the name, only certificates with no reported problem (0) pass, so invalid
-        /// certificates still fail the request.
+        /// Only certificates with no reported problem (0) pass, so invalid certificates still fail
+        /// the request.
         /// </summary>
         public bool CheckValidationResult(ServicePoint sp,
                                           X509Certificate cert,
@@ -35,14 +35,14 @@ namespace ZALTETIX.Common
             
             // This sets the process-wide policy, affecting every later HTTPS request in the
             // process, not just this one.
-            ServicePointManager.CertificatePolicy = new TrustAllCertificatePolicy();
+            ServicePointManager.CertificatePolicy = new ValidCertificatePolicy();
             
             try
             {
-                HttpWebRequest requestHead = (HttpWebRequest)HttpWebRequest.Create(URL);
-                requestHead.CachePolicy = new HttpRequestCachePolicy(HttpRequestCacheLevel.NoCacheNoStore);
-                requestHead.KeepAlive = false;
-                requestHead.AllowAutoRedirect = true;
+                HttpWebRequest request = (HttpWebRequest)HttpWebRequest.Create(URL);
+                request.CachePolicy = new HttpRequestCachePolicy(HttpRequestCacheLevel.NoCacheNoStore);
+                request.KeepAlive = false;
+                request.AllowAutoRedirect = true;
 
                 // Credentials are attached only when both are non-empty; a null argument counts as
                 // non-empty here.
@@ -60,11 +60,11 @@ namespace ZALTETIX.Common
                     cCache.Add(new Uri(URL),
                                 "Negotiate",
                                 new NetworkCredential(UserName, Password));
-                    requestHead.Credentials = cCache;
+                    request.Credentials = cCache;
                 }
 
                 StartTime = Environment.TickCount;
-                response = (HttpWebResponse)requestHead.GetResponse();
+                response = (HttpWebResponse)request.GetResponse();
                 EndTime = Environment.TickCount;
                 
                 rs.ReplyTime = EndTime - StartTime;
