@@ -90,7 +90,7 @@ namespace ZALTETIX.Common
 		/// parse data from string into this object.
 		/// </summary>
 		/// <param name="data">string to parse.</param>
-		/// <returns>True on succes, False on failure</returns>
+		/// <returns>True on success, False on failure</returns>
 		public bool Parse(string data)
 		{
 			string[] parts = data.Split('\t');
@@ -128,7 +128,7 @@ namespace ZALTETIX.Common
 
 		#region MonitorDB - SQLServer
 		/// <summary>
-		/// Is rquest with given ID exists in MonitorDB.
+		/// Does the request with given ID exist in MonitorDB.
 		/// </summary>
 		/// <param name="id">Request ID.</param>
 		/// <returns>true - exist, false - not exists.</returns>

@@ -35,7 +35,7 @@ namespace ZALTETIX.Common
 		public string Data = "";
 
 		/// <summary>
-		/// Default cosntructor
+		/// Default constructor
 		/// </summary>
 		public ZALTETIXCommand()
 		{
@@ -53,7 +53,7 @@ namespace ZALTETIX.Common
 		/// <summary>
 		/// parse data from stream
 		/// </summary>
-		/// <param name="data">byte array sream received from apiator.</param>
+		/// <param name="data">Command bytes received from stream.</param>
 		public void Parse(byte[] data)
 		{
 			switch (data.Length < 3 ? "" : Encoding.ASCII.GetString(data,0,3).ToUpper())
