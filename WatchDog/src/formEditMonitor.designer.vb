@@ -1,5 +1,4 @@
 Imports C1.Win.C1Input
-Imports WatchDog.main
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class formEditMonitor
     Inherits C1.Win.C1Ribbon.C1RibbonForm

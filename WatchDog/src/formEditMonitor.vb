@@ -1,8 +1,6 @@
 Imports WatchDog.zaltetix.Common
-Imports WatchDog.zaltetix.DB
 Imports C1.Win.C1FlexGrid
 Imports WatchDog.zaltetix.Application
-Imports WatchDog.main
 
 Public Class formEditMonitor
 

@@ -1,7 +1,3 @@
-Imports ZALTETIX.WatchDog.Threading
-Imports ZALTETIX.Diagnostics
-Imports ZALTETIX.WatchDog.Application
-Imports ZALTETIX.WatchDog.Application.Configuration
 Public Class formSMSSettings
     Inherits C1.Win.C1Ribbon.C1RibbonForm
     Implements ZALTETIX.Application.KeyStoreCallBack

@@ -1,8 +1,6 @@
 Imports System.Xml.XPath
-Imports C1.Win.C1Chart.Util
 Imports C1.Win.C1FlexGrid
 Imports C1.Win.C1Ribbon
-Imports ZALTETIX.MoniTools
 Imports ZALTETIX.Common
 
 Partial Public Class mainForm

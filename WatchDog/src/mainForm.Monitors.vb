@@ -1,8 +1,6 @@
 Imports System.Web
-Imports C1.Chart
 Imports Xceed.Chart.Core
 Imports Xceed.Chart.Utilities
-Imports C1.Chart.Style
 Imports System.Data
 Imports C1.Win.C1Ribbon
 Imports Xceed.Chart.Standard
@@ -10,7 +8,6 @@ Imports Xceed.Chart.GraphicsCore
 Imports WatchDog.ZALTETIX.Common
 Imports WatchDog.ZALTETIX.Application
 Imports BlackHen.Threading
-Imports WatchDog.ZALTETIX.Configure
 Imports System.Net.Mail
 
 Partial Public Class mainForm

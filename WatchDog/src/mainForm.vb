@@ -3,9 +3,6 @@ Imports System.ComponentModel
 Imports C1.Win.C1Ribbon
 Imports C1.Win.C1FlexGrid
 Imports C1.Win.C1FlexGrid.Util
-Imports C1.Win.C1Preview
-Imports C1.Win.C1Report
-Imports C1.Win.C1Chart
 Imports BlackHen.Threading
 Imports C1.Data.Express
 Imports System.Deployment.Application
