@@ -169,8 +169,8 @@ Public Class AlertTests
         End Using
     End Sub
 
-    Private Shared Function NewItem(ByVal f As mainForm, ByVal id As Integer, ByVal alertType As Integer, ByVal status As StatusCode) As MonitoredRequstEx
-        Dim item As New MonitoredRequstEx(f, id, MonitorProtocol.HTTP, "http://127.0.0.1:9/", 80, "", "", False, "", False, False, 1, 0, TimeSpan.Zero, New TimeSpan(23, 59, 0), 127, 1, 1,
+    Private Shared Function NewItem(ByVal f As mainForm, ByVal id As Integer, ByVal alertType As Integer, ByVal status As StatusCode) As MonitoredRequestEx
+        Dim item As New MonitoredRequestEx(f, id, MonitorProtocol.HTTP, "http://127.0.0.1:9/", 80, "", "", False, "", False, False, 1, 0, TimeSpan.Zero, New TimeSpan(23, 59, 0), 127, 1, 1,
                                           alertType, "admin@example.org", "+15550123", "Site down", "Site up", "sms down", "sms up", "popup down", "popup up")
         item.Response.RequestID = id
         item.Response.StatusCode = status

@@ -210,8 +210,8 @@ Public Class MonitoringTests
         Return CInt(TestDb.Exec(db, "SELECT max(ID) FROM MonitorRules"))
     End Function
 
-    Private Shared Function NewItem(ByVal f As mainForm, ByVal id As Integer, ByVal rule As Integer) As MonitoredRequstEx
-        Dim item As New MonitoredRequstEx(f, id, MonitorProtocol.HTTP, "http://127.0.0.1:9/", 9, "", "", False, "", False, False, 0, rule, TimeSpan.Zero, New TimeSpan(23, 59, 59), 127, 5, 2, 0, "", "", "", "", "", "", "", "")
+    Private Shared Function NewItem(ByVal f As mainForm, ByVal id As Integer, ByVal rule As Integer) As MonitoredRequestEx
+        Dim item As New MonitoredRequestEx(f, id, MonitorProtocol.HTTP, "http://127.0.0.1:9/", 9, "", "", False, "", False, False, 0, rule, TimeSpan.Zero, New TimeSpan(23, 59, 59), 127, 5, 2, 0, "", "", "", "", "", "", "", "")
         item.Response.RequestID = id
         item.Response.RuleID = rule
         item.Rule.dtNextCheck = Date.Now.AddMinutes(5)

@@ -300,7 +300,7 @@ Partial Public Class mainForm
         Return result
     End Function
 
-    Private Function SendPopupAlert(ByVal item As MonitoredRequstEx) As String
+    Private Function SendPopupAlert(ByVal item As MonitoredRequestEx) As String
         Dim result As String = Nothing
 
         Try

@@ -5,7 +5,7 @@ Imports ZALTETIX.Common
 ''' A monitored item whose Rule also carries alert settings: recipient address, phone, and down/up
 ''' message texts for e-mail, SMS and popup.
 ''' </summary>
-Public Class MonitoredRequstEx
+Public Class MonitoredRequestEx
     Inherits MonitoredItem
 
     Public Sub New(ByVal Operation As OperationSet, ByVal RequestID As Integer, ByVal Protocol As MonitorProtocol, ByVal URL As String, ByVal Port As Integer, ByVal UserName As String, ByVal Password As String, ByVal UsePassive As Boolean, ByVal HashCode As String, ByVal CheckContent As Boolean, ByVal AlertOnChanged As Boolean, ByVal errorCount As Integer, ByVal ruleID As Integer, ByVal startTime As TimeSpan, ByVal endTime As TimeSpan, ByVal weekDays As Integer, ByVal checkPeriod As Integer, ByVal sendAfter As Integer, ByVal alertType As Integer, ByVal alertEmail As String, ByVal alertPhone As String, ByVal EmailTextDown As String, ByVal EmailTextUp As String, ByVal SMSTextDown As String, ByVal SMSTextUp As String, ByVal PopupTextDown As String, ByVal PopupTextUp As String)
