@@ -19,7 +19,7 @@ Public Class ReportTests
     End Function
 
     Private Shared Function OpenReport(ByVal f As mainForm) As formAvailability
-        Invoke(f, "ShowAvialAbility")
+        Invoke(f, "ShowAvailability")
         Return CType(f.GetType().GetField("_m_Availability", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), formAvailability)
     End Function
 

@@ -179,9 +179,9 @@ Partial Public Class mainForm
 #End Region
 #Region "Availability"
     Private Sub buttonAvailability_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonAvailability.Click
-        ShowAvialAbility()
+        ShowAvailability()
     End Sub
-    Private Sub ShowAvialAbility()
+    Private Sub ShowAvailability()
         ' One availability window is reused across clicks. Its Disposed handler clears the field
         ' so a new window is built after it is closed.
         If m_Availability Is Nothing Then
@@ -286,7 +286,7 @@ Partial Public Class mainForm
     End Sub
 
     ''' <summary>
-    ''' Without this reset, ShowAvialAbility would keep using the disposed form.
+    ''' Without this reset, ShowAvailability would keep using the disposed form.
     ''' </summary>
     Private Sub m_Availability_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_Availability.Disposed
         m_Availability = Nothing
