@@ -305,13 +305,12 @@ Partial Public Class mainForm
                 While reader.Read
                     ' Columns are read by position from the getRequests result, so its column
                     ' order must not change. Column 6 is the monitor ID, columns 0 to 5 feed the
-                    ' rule fields, and the last argument reads column 25 because THREADS_COUNT is
-                    ' 25.
+                    ' rule fields.
                     req = New MonitoredRequestEx(Me, CInt(reader.GetValue(6)), CInt(reader.GetValue(7)), CStr(NullToString(reader.GetValue(8))), CInt(reader.GetValue(9)), CStr(NullToString(reader.GetValue(10))), CStr(NullToString(reader.GetValue(11))), _
                         CBool(reader.GetValue(12)), CStr(NullToString(reader.GetValue(13))), CBool(reader.GetValue(14)), CBool(reader.GetValue(15)), CInt(NullToInteger(reader.GetValue(16))),
                         CInt(reader.GetValue(0)), CType(reader.GetValue(1).TimeOfDay, TimeSpan), CType(reader.GetValue(2).TimeOfDay, TimeSpan), CInt(reader.GetValue(3)), CInt(reader.GetValue(4)), CInt(reader.GetValue(5)),
                         CInt(reader.GetValue(17)), CStr(NullToString(reader.GetValue(18))), CStr(NullToString(reader.GetValue(19))), CStr(NullToString(reader.GetValue(20))), CStr(NullToString(reader.GetValue(21))), _
-                        CStr(NullToString(reader.GetValue(22))), CStr(NullToString(reader.GetValue(23))), CStr(NullToString(reader.GetValue(24))), CStr(NullToString(reader.GetValue(THREADS_COUNT))))
+                        CStr(NullToString(reader.GetValue(22))), CStr(NullToString(reader.GetValue(23))), CStr(NullToString(reader.GetValue(24))), CStr(NullToString(reader.GetValue(25))))
 
 
                     res.Add(req)
