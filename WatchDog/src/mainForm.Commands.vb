@@ -46,7 +46,7 @@ Partial Public Class mainForm
         m_chartTime.Axis(Xceed.Chart.Core.StandardAxis.PrimaryX).ScaleMode = Xceed.Chart.Core.AxisScaleMode.Dimension
         ' Automatic labels are turned off on the dimension X scale, so the X axis shows no
         ' generated labels.
-        CType(m_chartTime.Axis(Xceed.Chart.Core.StandardAxis.PrimaryX).DimensionScale, Xceed.Chart.Core.AxisScale).AutoLabels = False
+        m_chartTime.Axis(Xceed.Chart.Core.StandardAxis.PrimaryX).DimensionScale.AutoLabels = False
 
         m_chartTime.Series.Clear()
         m_loadTime = m_chartTime.Series.Add(Xceed.Chart.Core.SeriesType.Bar)

@@ -306,11 +306,11 @@ Partial Public Class mainForm
                     ' Columns are read by position from the getRequests result, so its column
                     ' order must not change. Column 6 is the monitor ID, columns 0 to 5 feed the
                     ' rule fields.
-                    req = New MonitoredRequestEx(Me, CInt(reader.GetValue(6)), CInt(reader.GetValue(7)), CStr(NullToString(reader.GetValue(8))), CInt(reader.GetValue(9)), CStr(NullToString(reader.GetValue(10))), CStr(NullToString(reader.GetValue(11))), _
-                        CBool(reader.GetValue(12)), CStr(NullToString(reader.GetValue(13))), CBool(reader.GetValue(14)), CBool(reader.GetValue(15)), CInt(NullToInteger(reader.GetValue(16))),
+                    req = New MonitoredRequestEx(Me, CInt(reader.GetValue(6)), CInt(reader.GetValue(7)), NullToString(reader.GetValue(8)), CInt(reader.GetValue(9)), NullToString(reader.GetValue(10)), NullToString(reader.GetValue(11)), _
+                        CBool(reader.GetValue(12)), NullToString(reader.GetValue(13)), CBool(reader.GetValue(14)), CBool(reader.GetValue(15)), NullToInteger(reader.GetValue(16)),
                         CInt(reader.GetValue(0)), CType(reader.GetValue(1).TimeOfDay, TimeSpan), CType(reader.GetValue(2).TimeOfDay, TimeSpan), CInt(reader.GetValue(3)), CInt(reader.GetValue(4)), CInt(reader.GetValue(5)),
-                        CInt(reader.GetValue(17)), CStr(NullToString(reader.GetValue(18))), CStr(NullToString(reader.GetValue(19))), CStr(NullToString(reader.GetValue(20))), CStr(NullToString(reader.GetValue(21))), _
-                        CStr(NullToString(reader.GetValue(22))), CStr(NullToString(reader.GetValue(23))), CStr(NullToString(reader.GetValue(24))), CStr(NullToString(reader.GetValue(25))))
+                        CInt(reader.GetValue(17)), NullToString(reader.GetValue(18)), NullToString(reader.GetValue(19)), NullToString(reader.GetValue(20)), NullToString(reader.GetValue(21)), _
+                        NullToString(reader.GetValue(22)), NullToString(reader.GetValue(23)), NullToString(reader.GetValue(24)), NullToString(reader.GetValue(25)))
 
 
                     res.Add(req)

@@ -491,7 +491,7 @@ Partial Public Class mainForm
             pieSeries.LabelMode = Xceed.Chart.Core.PieLabelMode.None
             pieSeries.Appearance.FillMode = Xceed.Chart.Core.AppearanceFillMode.DataPoints
 
-            pieSeries.BeginAngle = 45 - CInt(0)
+            pieSeries.BeginAngle = 45
 
             pieSeries.Legend.Mode = Xceed.Chart.Core.SeriesLegendMode.DataPoints
         End With

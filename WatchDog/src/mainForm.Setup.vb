@@ -77,9 +77,9 @@ Partial Public Class mainForm
         ' "error", "Normal" and "warning" must exist in gridLog.Styles.
         gridLog.AddItem(CStr(Date.Now) & vbTab & msg)
         Select Case state
-            Case LogState.lsError : gridLog.Rows(CInt(gridLog.Rows.Count - 1)).Style = gridLog.Styles("error")
-            Case LogState.lsNormal : gridLog.Rows(CInt(gridLog.Rows.Count - 1)).Style = gridLog.Styles("Normal")
-            Case LogState.lsWarning : gridLog.Rows(CInt(gridLog.Rows.Count - 1)).Style = gridLog.Styles("warning")
+            Case LogState.lsError : gridLog.Rows(gridLog.Rows.Count - 1).Style = gridLog.Styles("error")
+            Case LogState.lsNormal : gridLog.Rows(gridLog.Rows.Count - 1).Style = gridLog.Styles("Normal")
+            Case LogState.lsWarning : gridLog.Rows(gridLog.Rows.Count - 1).Style = gridLog.Styles("warning")
         End Select
         gridLog.AutoSizeCols()
         gridLog.AutoSizeRows()
@@ -122,12 +122,12 @@ Partial Public Class mainForm
         If My.Settings.MainFormLeft = 0 Or My.Settings.MainFormTop = 0 Then
             Me.Location = New Point(CInt((Screen.PrimaryScreen.Bounds.Width - Me.Width) / 2), CInt((Screen.PrimaryScreen.Bounds.Height - Me.Height) / 2))
         Else
-            Me.Location = New Point(CInt(My.Settings.MainFormLeft), CInt(My.Settings.MainFormTop))
+            Me.Location = New Point(My.Settings.MainFormLeft, My.Settings.MainFormTop)
         End If
         ' If this differs from the current style, VisualStyleChanged restyles the grids and
         ' tooltip and writes the value back to My.Settings.
         Me.VisualStyle = My.Settings.VisualStyle
-        Me.WindowState = CInt(My.Settings.MainFormState)
+        Me.WindowState = My.Settings.MainFormState
         Me.Text = My.Application.Info.ProductName
 
         ' The first ml_UpdateControls call above labels the controls once. This subscription
@@ -327,7 +327,7 @@ Partial Public Class mainForm
     Private Sub saveFields(ByVal row As C1.Data.C1DataRow, ByVal f As formEditMonitor)
         With row
             ' Loaded is set to False along with the edited fields.
-            .Item("dtModified") = CDate(Date.Now)
+            .Item("dtModified") = Date.Now
             .Item("Protocol") = f.Protocol
             .Item("URL") = f.URL
             .Item("Port") = f.Port
