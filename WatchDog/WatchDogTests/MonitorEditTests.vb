@@ -4,7 +4,7 @@ Imports WatchDog.ZALTETIX.Common
 Imports ZALTETIX.Common
 
 ''' <summary>
-''' Jobs 2-5: the monitor and rule dialogs, and the main window's add, edit, delete, start and stop,
+''' The monitor and rule dialogs, and the main window's add, edit, delete, start and stop,
 ''' against a database made from the schema. Modal dialogs are answered from timers, as a user would.
 ''' </summary>
 Public Class MonitorEditTests

@@ -6,7 +6,7 @@ Imports WatchDog
 Imports ZALTETIX.Common
 
 ''' <summary>
-''' Monitoring in the main window (jobs 6-8): checks of loopback servers saved through
+''' Monitoring in the main window: checks of loopback servers saved through
 ''' SaveResponseMethod, the due rules that getRequests gives, charts and stored pages.
 ''' </summary>
 Public Class MonitoringTests

@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports WatchDog
 
 ''' <summary>
-''' Reports and the rest of the window (issue 7): availability statistics and print preview, clearing
+''' Reports and the rest of the window: availability statistics and print preview, clearing
 ''' statistics for a date range, About / Register, visual style, window place, Help.
 ''' </summary>
 Public Class ReportTests
