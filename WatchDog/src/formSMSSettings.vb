@@ -39,14 +39,14 @@ Public Class formSMSSettings
 
     Private Sub buttonBuy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonBuy.Click
         ' Only one browser window is kept. Detach clears it so the next Buy opens a new one.
-        If _navagation Is Nothing Then
-            _navagation = New formBrowser()
+        If _navigation Is Nothing Then
+            _navigation = New formBrowser()
             ' Bought keys come back through StoreKeys on this form.
-            _navagation.KeyStoreForm = Me
+            _navigation.KeyStoreForm = Me
         End If
-        _navagation.URL = My.Settings.BuySMSURL
-        _navagation.VisualStyle = Me.VisualStyle
-        _navagation.Show()
+        _navigation.URL = My.Settings.BuySMSURL
+        _navigation.VisualStyle = Me.VisualStyle
+        _navigation.Show()
     End Sub
 
     ''' <summary>
@@ -74,19 +74,19 @@ Public Class formSMSSettings
     Public Sub URLChanged(ByVal url As String) Implements ZALTETIX.Application.KeyStoreCallBack.URLChanged
 
     End Sub
-    Dim _navagation As formBrowser
+    Dim _navigation As formBrowser
     Private _languageChanged As EventHandler = AddressOf Me.ml_UpdateControls
     Public Sub Detach() Implements ZALTETIX.Application.KeyStoreCallBack.Detach
-        _navagation = Nothing
+        _navigation = Nothing
     End Sub
 #End Region
 
 
     Private Sub formSMSSettings_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' The browser is closed with the dialog so it cannot call back into a closed form.
-        If Not _navagation Is Nothing Then
-            _navagation.Close()
-            _navagation = Nothing
+        If Not _navigation Is Nothing Then
+            _navigation.Close()
+            _navigation = Nothing
         End If
         RemoveHandler MlRuntime.MlRuntime.LanguageChanged, _languageChanged
     End Sub
