@@ -1,6 +1,6 @@
-Imports WatchDog.zaltetix.Common
+Imports WatchDog.ZALTETIX.Common
 Imports C1.Win.C1FlexGrid
-Imports WatchDog.zaltetix.Application
+Imports WatchDog.ZALTETIX.Application
 
 Public Class formEditMonitor
 
