@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports WatchDog
 
 ''' <summary>
-''' Reports and the rest of the window (issue 7): availability statistics and print preview, clearing
+''' Reports and the rest of the window: availability statistics and print preview, clearing
 ''' statistics for a date range, About / Register, visual style, window place, Help.
 ''' </summary>
 Public Class ReportTests
@@ -19,7 +19,7 @@ Public Class ReportTests
     End Function
 
     Private Shared Function OpenReport(ByVal f As mainForm) As formAvailability
-        Invoke(f, "ShowAvialAbility")
+        Invoke(f, "ShowAvailability")
         Return CType(f.GetType().GetField("_m_Availability", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), formAvailability)
     End Function
 

@@ -300,7 +300,7 @@ Partial Public Class mainForm
         Return result
     End Function
 
-    Private Function SendPopupAlert(ByVal item As MonitoredRequstEx) As String
+    Private Function SendPopupAlert(ByVal item As MonitoredRequestEx) As String
         Dim result As String = Nothing
 
         Try
@@ -491,7 +491,7 @@ Partial Public Class mainForm
             pieSeries.LabelMode = Xceed.Chart.Core.PieLabelMode.None
             pieSeries.Appearance.FillMode = Xceed.Chart.Core.AppearanceFillMode.DataPoints
 
-            pieSeries.BeginAngle = 45 - CInt(0)
+            pieSeries.BeginAngle = 45
 
             pieSeries.Legend.Mode = Xceed.Chart.Core.SeriesLegendMode.DataPoints
         End With
