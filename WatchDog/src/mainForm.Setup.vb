@@ -250,7 +250,7 @@ Partial Public Class mainForm
 
         ' The server receives this form and exposes its work queue, which is bound to q for its
         ' events.
-        monitorServer = New Global.ZALTETIX.Common.MonitorServer(Me, WORK_INTERVAL, THREADS_COUNT, CONCURENTS_COUNT)
+        monitorServer = New Global.ZALTETIX.Common.MonitorServer(Me, WORK_INTERVAL, THREADS_COUNT, CONCURRENT_COUNT)
         q = monitorServer.Queue
         monitorServer.Start()
 

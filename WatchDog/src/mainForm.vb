@@ -111,11 +111,11 @@ Partial Public Class mainForm
 
 #Region " Private size constants for thread pool "
     ''' <summary>
-    ''' These three values size the thread pool; CONCURENTS_COUNT is twice THREADS_COUNT, 50 against
+    ''' These three values size the thread pool; CONCURRENT_COUNT is twice THREADS_COUNT, 50 against
     ''' 25.
     ''' </summary>
     Private Const WORK_INTERVAL As Integer = 1000
-    Private Const CONCURENTS_COUNT As Integer = 50
+    Private Const CONCURRENT_COUNT As Integer = 50
     Private Const THREADS_COUNT As Integer = 25
 #End Region
     Private Const LOG_MAX_LINES As Integer = 10000
